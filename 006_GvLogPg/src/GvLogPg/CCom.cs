@@ -1,0 +1,11 @@
+using System.Windows.Forms;
+
+namespace GvLogPg
+{
+    /// <summary>
+    /// Holds no members.
+    /// </summary>
+    public class CCom
+    {
+    }
+}
