@@ -1,0 +1,65 @@
+using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Text;
+
+namespace SuiteTests
+{
+    /// Runs a part's built program in a fresh folder, as a user runs it.
+    static class Run
+    {
+        public static readonly string Root = FindRoot();
+        public static readonly Encoding Sjis = Encoding.GetEncoding("Shift_JIS");
+
+        static string FindRoot()
+        {
+            var d = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
+            while (!File.Exists(Path.Combine(d.FullName, "Directory.Build.props"))) d = d.Parent;
+            return d.FullName;
+        }
+
+        /// A new temp folder holding a copy of the part's build output (bin/Debug/net48).
+        public static string Fresh(string part)
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "suite-" + Guid.NewGuid().ToString("N"));
+            CopyDir(Path.Combine(Root, part, "src", "bin", "Debug", "net48"), dir);
+            return dir;
+        }
+
+        public static void CopyDir(string from, string to)
+        {
+            Directory.CreateDirectory(to);
+            foreach (var f in Directory.GetFiles(from)) File.Copy(f, Path.Combine(to, Path.GetFileName(f)), true);
+            foreach (var d in Directory.GetDirectories(from)) CopyDir(d, Path.Combine(to, Path.GetFileName(d)));
+        }
+
+        /// Starts "mono exe args" in dir with MONO_IOMAP=all; returns the process.
+        public static Process Start(string dir, string exe, string args = "")
+        {
+            var psi = new ProcessStartInfo("mono", "\"" + Path.Combine(dir, exe) + "\" " + args)
+            {
+                WorkingDirectory = dir,
+                UseShellExecute = false,
+            };
+            psi.EnvironmentVariables["MONO_IOMAP"] = "all";
+            return Process.Start(psi);
+        }
+
+        /// Runs the program to its end; fails when it is still running after the timeout.
+        public static int Exe(string dir, string exe, string args = "", int seconds = 60)
+        {
+            using (var p = Start(dir, exe, args))
+            {
+                if (!p.WaitForExit(seconds * 1000))
+                {
+                    p.Kill();
+                    throw new TimeoutException(exe + " did not end by itself");
+                }
+                return p.ExitCode;
+            }
+        }
+
+        public static string Text(string path) => File.ReadAllText(path, Encoding.UTF8);
+    }
+}
