@@ -86,7 +86,7 @@ namespace CSPDFCheckerLibrary2
                 this.reader = new PdfReader(strFileName);
                 // Succeeds only when the trailer has a Root entry. A readable file without a
                 // catalog returns false and records no error.
-                if (this.reader.Trailer.Get(PdfName.ROOT) != null)
+                if (this.reader.Trailer.Get(PdfName.Root) != null)
                 {
                     Ret = true;
                 }
@@ -158,7 +158,7 @@ namespace CSPDFCheckerLibrary2
                 // Sizes are truncated to whole points before the range test in PageLayoutCheck.
                 Width = (int)reader.GetPageSize(nPageNo).Width;
                 Height = (int)reader.GetPageSize(nPageNo).Height;
-                PdfNumber pn = reader.GetPageN(nPageNo).GetAsNumber(PdfName.ROTATE);
+                PdfNumber pn = reader.GetPageN(nPageNo).GetAsNumber(PdfName.Rotate);
 
                 if (pn != null)
                 {
@@ -265,7 +265,7 @@ namespace CSPDFCheckerLibrary2
             //氦工
             try
             {
-                if (!this.IsPdfNameObject(nPageNo, PdfName.THUMB))
+                if (!this.IsPdfNameObject(nPageNo, PdfName.Thumb))
                 {
                     this.PageThumbFlag = false;
                 }
@@ -332,11 +332,11 @@ namespace CSPDFCheckerLibrary2
                 for (int loopi = 1; loopi <= nPageNum; loopi++)
                 {
 
-                    PdfDictionary Resources = this.reader.GetPageN(loopi).GetAsDict(PdfName.RESOURCES);
+                    PdfDictionary Resources = this.reader.GetPageN(loopi).GetAsDict(PdfName.Resources);
 
                     if (Resources != null)
                     {
-                        dictfont = Resources.GetAsDict(PdfName.FONT);
+                        dictfont = Resources.GetAsDict(PdfName.Font);
 
                         if (dictfont != null)
                         {
@@ -350,7 +350,7 @@ namespace CSPDFCheckerLibrary2
                         {
                             // A page with an XObject but no direct Font dictionary is skipped as a
                             // pass. Fonts inside form XObjects are never inspected.
-                            if (Resources.GetDirectObject(PdfName.XOBJECT) != null)
+                            if (Resources.GetDirectObject(PdfName.Xobject) != null)
                             {
                                 continue;
                             }
@@ -378,11 +378,11 @@ namespace CSPDFCheckerLibrary2
             bool Ret = true;
             PdfName fontRezName = null;
             PdfDictionary fontRezObj = new PdfDictionary();
-            PdfObject[] keyVal = null;
+            PdfName[] keyVal = null;
 
             try
             {
-                keyVal = new PdfObject[inObjD.Keys.Count];
+                keyVal = new PdfName[inObjD.Keys.Count];
                 // Keys are copied to an array first so that each one can be looked up by index.
                 inObjD.Keys.CopyTo(keyVal, 0);
                 for (int loopi = 0; loopi < inObjD.Keys.Count; loopi++)
@@ -417,11 +417,11 @@ namespace CSPDFCheckerLibrary2
             PdfArray rArray = null;
             try
             {
-                workID = inObjD.GetAsDict(PdfName.FONTDESCRIPTOR);
+                workID = inObjD.GetAsDict(PdfName.Fontdescriptor);
                 if (workID == null)
                 {
                     // マQレベルのフォント情螭扦匹筏 
-                    rArray = inObjD.GetAsArray(PdfName.DESCENDANTFONTS);
+                    rArray = inObjD.GetAsArray(PdfName.Descendantfonts);
                     // Type0 fonts keep their descriptor in DescendantFonts. A descendant with no
                     // descriptor is skipped, and if every descendant is skipped, Ret stays false.
                     if (rArray == null)
@@ -458,7 +458,7 @@ namespace CSPDFCheckerLibrary2
                         for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
                         {
                             workID = (PdfDictionary)rArray.GetAsDict(loopi);
-                            workID = workID.GetAsDict(PdfName.FONTDESCRIPTOR);
+                            workID = workID.GetAsDict(PdfName.Fontdescriptor);
                             if (workID != null)
                             {
                                 Ret = this.LastFontCheck(workID);
@@ -494,9 +494,9 @@ namespace CSPDFCheckerLibrary2
             bool Ret = false;
             // A descriptor with any FontFile, FontFile2 or FontFile3 entry means the font is
             // embedded, which fails this check.
-            if (inObjD.GetDirectObject(PdfName.FONTFILE) == null &&
-                inObjD.GetDirectObject(PdfName.FONTFILE2) == null &&
-                inObjD.GetDirectObject(PdfName.FONTFILE3) == null)
+            if (inObjD.GetDirectObject(PdfName.Fontfile) == null &&
+                inObjD.GetDirectObject(PdfName.Fontfile2) == null &&
+                inObjD.GetDirectObject(PdfName.Fontfile3) == null)
             {
                 Ret = true;
             }
@@ -525,7 +525,7 @@ namespace CSPDFCheckerLibrary2
                 this.visitedPageNodes.Clear();
                 // A missing OpenAction is reported as "default", because viewers then open the
                 // file at their own default zoom.
-                PdfObject OpenActionObj = this.reader.Catalog.GetDirectObject(PdfName.OPENACTION);
+                PdfObject OpenActionObj = this.reader.Catalog.GetDirectObject(PdfName.Openaction);
 
                 if (OpenActionObj == null)
                 {
@@ -553,9 +553,9 @@ namespace CSPDFCheckerLibrary2
                 PdfIndirectReference objA1 = cnk.GetAsIndirectObject(0);
                 // The page tree is walked from the Root entry's /Pages entry. The destination's
                 // first element must be an indirect page reference for the page test to run.
-                PdfIndirectReference objR = (PdfIndirectReference)this.reader.Trailer.Get(PdfName.ROOT);
+                PdfIndirectReference objR = (PdfIndirectReference)this.reader.Trailer.Get(PdfName.Root);
                 PdfDictionary objH1 = (PdfDictionary)this.reader.GetPdfObject(objR.Number);
-                PdfIndirectReference objPgz = (PdfIndirectReference)objH1.Get(PdfName.PAGES);
+                PdfIndirectReference objPgz = (PdfIndirectReference)objH1.Get(PdfName.Pages);
 
                 if (objPgz == null) return Ret;
                 if (objA1 != null)
@@ -593,7 +593,7 @@ namespace CSPDFCheckerLibrary2
             try
             {
                 //条涫X[true]
-                if (objArry.ArrayList.Contains(PdfName.XYZ))
+                if (objArry.ArrayList.Contains(PdfName.Xyz))
                 {
                     //哎味哀-----------------------
                     if (objArry.GetAsNumber(4) == null)
@@ -614,23 +614,23 @@ namespace CSPDFCheckerLibrary2
                     }
                 }
                 //条涫X[false]----------------
-                else if (objArry.ArrayList.Contains(PdfName.FIT))
+                else if (objArry.ArrayList.Contains(PdfName.Fit))
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢全体表示｣");
                 }
-                else if (objArry.ArrayList.Contains(PdfName.FITH))
+                else if (objArry.ArrayList.Contains(PdfName.Fith))
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢幅に合わせる｣");
                 }
-                else if (objArry.ArrayList.Contains(PdfName.FITBH))
+                else if (objArry.ArrayList.Contains(PdfName.Fitbh))
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢描写領域の幅に合わせる｣");
                 }
-                else if (objArry.ArrayList.Contains(PdfName.FITV))
+                else if (objArry.ArrayList.Contains(PdfName.Fitv))
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢高さに合わせる｣");
                 }
-                else if (objArry.ArrayList.Contains(PdfName.FITBV))
+                else if (objArry.ArrayList.Contains(PdfName.Fitbv))
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢描写領域の高さに合わせる｣");
                 }
@@ -674,7 +674,7 @@ namespace CSPDFCheckerLibrary2
                 PdfDictionary tObj = (PdfDictionary)reader.GetPdfObject(iObjectNo);
 
                 //ペ`ジオブジェクトの涫冤u当か判定
-                if (tObj.Get(PdfName.TYPE).ToString() == PdfName.PAGE.ToString())
+                if (tObj.Get(PdfName.TYPE).ToString() == PdfName.Page.ToString())
                 {
                     //ペ`ジ数の取得
                     this.StartPageNo += 1;
@@ -689,7 +689,7 @@ namespace CSPDFCheckerLibrary2
                 else
                 {
                     //子供要素のチェック
-                    KidsArray = tObj.GetAsArray(PdfName.KIDS);
+                    KidsArray = tObj.GetAsArray(PdfName.Kids);
                     if (KidsArray == null)
                     {
                         return Ret;
@@ -730,7 +730,7 @@ namespace CSPDFCheckerLibrary2
 
             try
             {
-                if (chkobj.Get(PdfName.A) == null && chkobj.Get(PdfName.DEST) == null)
+                if (chkobj.Get(PdfName.A) == null && chkobj.Get(PdfName.Dest) == null)
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_LINKOUTLINES, null);
                     return Ret;
@@ -755,7 +755,7 @@ namespace CSPDFCheckerLibrary2
                 while (true)
                 {
                     // ある直下の子ノ`ドをチェック（深さ碛Dファ`スト的なもの）
-                    PdfIndirectReference First = (PdfIndirectReference)next.Get(PdfName.FIRST);
+                    PdfIndirectReference First = (PdfIndirectReference)next.Get(PdfName.First);
                     // If Add fails, the node was already visited, and it is skipped so that a
                     // cycle ends the loop.
                     if (First != null && this.visitedOutlineNodes.Add(First.Number))
@@ -775,8 +775,8 @@ namespace CSPDFCheckerLibrary2
                         }
                     }
 
-                    // PdfName.TITLE があったら、リンクが存在するかどうかもチェックしておく
-                    if (next.Get((PdfName.TITLE)) != null
+                    // PdfName.Title があったら、リンクが存在するかどうかもチェックしておく
+                    if (next.Get((PdfName.Title)) != null
                         // リンクされていないOutlineの存在をチェック
                         && !this.OutlineLinkCheck(next))
                     {
@@ -784,7 +784,7 @@ namespace CSPDFCheckerLibrary2
                     }
 
                     // これから　次の で輾
-                    PdfIndirectReference Next = (PdfIndirectReference)next.Get(PdfName.NEXT);
+                    PdfIndirectReference Next = (PdfIndirectReference)next.Get(PdfName.Next);
                     // The walk ends at the last sibling or at a repeated node. In both cases the
                     // check passes.
                     if (Next == null || !this.visitedOutlineNodes.Add(Next.Number)) break;
@@ -820,7 +820,7 @@ namespace CSPDFCheckerLibrary2
                 this.OutlinesCnt = 0;
                 this.visitedOutlineNodes.Clear();
                 //アウトラインオブジェクトを取得
-                PdfIndirectReference oth = (PdfIndirectReference)this.reader.Catalog.Get(PdfName.OUTLINES);
+                PdfIndirectReference oth = (PdfIndirectReference)this.reader.Catalog.Get(PdfName.Outlines);
                 // Assumes /Outlines is an indirect reference. A direct dictionary causes a cast
                 // exception, which is reported as a read error.
                 if (oth == null)
