@@ -14,7 +14,7 @@ export MONO_IOMAP=all
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 rm -f TestResults.xml
 set +e
-xvfb-run -a mono "$runner" $(ls tests/*/bin/Debug/net48/*Tests.dll) -xml TestResults.xml -noshadow
+xvfb-run -a mono "$runner" $(for t in tests/*/; do n=$(basename $t); echo $t/bin/Debug/net48/$n.dll; done) -xml TestResults.xml -noshadow
 rc=$?
 set -e
 # The closing line: the runner's totals over every test assembly.

@@ -7,7 +7,7 @@ using System.Text;
 namespace SuiteTests
 {
     /// Runs a part's built program in a fresh folder, as a user runs it.
-    static class Run
+    public static class Run
     {
         public static readonly string Root = FindRoot();
         public static readonly Encoding Sjis = Encoding.GetEncoding("Shift_JIS");
