@@ -240,32 +240,32 @@ namespace GvErrPdf
                 /////////////////////////////////////////////////
                 //文字設定
                 HeadderFooter.fntDefaultFont = FontFactory.GetFont(HeadderFooter.szDefaultFontName, BaseFont.IDENTITY_H, false, nFontSize);
-                HeadderFooter.cDefaultFontColor = new Color(int.Parse(szFontColor[0]), int.Parse(szFontColor[1]), int.Parse(szFontColor[2]));
-                HeadderFooter.cDefaultBackColor = new Color(int.Parse(szBackColor[0]), int.Parse(szBackColor[1]), int.Parse(szBackColor[2]));
+                HeadderFooter.cDefaultFontColor = new BaseColor(int.Parse(szFontColor[0]), int.Parse(szFontColor[1]), int.Parse(szFontColor[2]));
+                HeadderFooter.cDefaultBackColor = new BaseColor(int.Parse(szBackColor[0]), int.Parse(szBackColor[1]), int.Parse(szBackColor[2]));
                 HeadderFooter.nDefaultFontSize = nFontSize;
                 HeadderFooter.fntDefaultBoldFont = FontFactory.GetFont(HeadderFooter.szDefaultFontName, BaseFont.IDENTITY_H, false, nFontSize, iTextSharp.text.Font.BOLD);
                 // Same face and size as the bold default font, with the colour then forced to pure
                 // red (255,0,0).
                 HeadderFooter.fntRedFont = FontFactory.GetFont(HeadderFooter.szDefaultFontName, BaseFont.IDENTITY_H, false, nFontSize, iTextSharp.text.Font.BOLD);
-                HeadderFooter.fntRedFont.Color = new Color(255, 0, 0);
-                HeadderFooter.cHeadderDefaultFontColor = new Color(int.Parse(szHeadderFontColor[0]), int.Parse(szHeadderFontColor[1]), int.Parse(szHeadderFontColor[2]));
-                HeadderFooter.cHeadderDefaultBackColor = new Color(int.Parse(szHeadderBackColor[0]), int.Parse(szHeadderBackColor[1]), int.Parse(szHeadderBackColor[2]));
+                HeadderFooter.fntRedFont.Color = new BaseColor(255, 0, 0);
+                HeadderFooter.cHeadderDefaultFontColor = new BaseColor(int.Parse(szHeadderFontColor[0]), int.Parse(szHeadderFontColor[1]), int.Parse(szHeadderFontColor[2]));
+                HeadderFooter.cHeadderDefaultBackColor = new BaseColor(int.Parse(szHeadderBackColor[0]), int.Parse(szHeadderBackColor[1]), int.Parse(szHeadderBackColor[2]));
                 HeadderFooter.nHeadderDefaultFontSize = nHeadderFontsize;
-                HeadderFooter.cHeadderTitleDefaultFontColor = new Color(int.Parse(szHeadderTitleFontColor[0]), int.Parse(szHeadderTitleFontColor[1]), int.Parse(szHeadderTitleFontColor[2]));
+                HeadderFooter.cHeadderTitleDefaultFontColor = new BaseColor(int.Parse(szHeadderTitleFontColor[0]), int.Parse(szHeadderTitleFontColor[1]), int.Parse(szHeadderTitleFontColor[2]));
                 HeadderFooter.nHeadderTitleDefaultFontSize = nHeadderTitleFontsize;
 
                 HeadderFooter.fntTableFont = FontFactory.GetFont(HeadderFooter.szDefaultFontName, BaseFont.IDENTITY_H, false, nFontSize);
 
                 HeadderFooter.fntWarningFont = FontFactory.GetFont(HeadderFooter.szWarningFontName, BaseFont.IDENTITY_H, false, nWarningFontsize);
-                HeadderFooter.cWarningFontColor = new Color(int.Parse(szWarningFontColor[0]), int.Parse(szWarningFontColor[1]), int.Parse(szWarningFontColor[2]));
-                HeadderFooter.cWarningBackColor = new Color(int.Parse(szWarningBackColor[0]), int.Parse(szWarningBackColor[1]), int.Parse(szWarningBackColor[2]));
+                HeadderFooter.cWarningFontColor = new BaseColor(int.Parse(szWarningFontColor[0]), int.Parse(szWarningFontColor[1]), int.Parse(szWarningFontColor[2]));
+                HeadderFooter.cWarningBackColor = new BaseColor(int.Parse(szWarningBackColor[0]), int.Parse(szWarningBackColor[1]), int.Parse(szWarningBackColor[2]));
                 HeadderFooter.nWarningFontSize = nWarningFontsize;
 
 
                 HeadderFooter.szTableCellPadding = getXmlNodeValueText(myXmlDoc, @"//DefaultSetting/TableCellPadding").Split(new string[] { "," }, StringSplitOptions.None);
                 HeadderFooter.nTableCellPadding = HeadderFooter.szTableCellPadding.Select(s => int.Parse(s)).ToArray();
 
-                HeadderFooter.cTableBorderColor = new Color(int.Parse(szTableBorderColor[0]), int.Parse(szTableBorderColor[1]), int.Parse(szTableBorderColor[2]));
+                HeadderFooter.cTableBorderColor = new BaseColor(int.Parse(szTableBorderColor[0]), int.Parse(szTableBorderColor[1]), int.Parse(szTableBorderColor[2]));
                 HeadderFooter.nTableBorderWidth = nTableBorderWidth;
 
                 /////////////////////////////////////////////////

@@ -21,22 +21,22 @@ namespace GvErrPdf
 
         public static string szDefaultFontName = "";
         public static iTextSharp.text.Font fntDefaultFont = null;
-        public static iTextSharp.text.Color cDefaultFontColor = null;
-        public static iTextSharp.text.Color cDefaultBackColor = null;
+        public static iTextSharp.text.BaseColor cDefaultFontColor = null;
+        public static iTextSharp.text.BaseColor cDefaultBackColor = null;
         public static  int nDefaultFontSize = 10;
-        public static iTextSharp.text.Color cHeadderDefaultFontColor = null;
-        public static iTextSharp.text.Color cHeadderDefaultBackColor = null;
+        public static iTextSharp.text.BaseColor cHeadderDefaultFontColor = null;
+        public static iTextSharp.text.BaseColor cHeadderDefaultBackColor = null;
         public static int nHeadderDefaultFontSize = 10;
-        public static iTextSharp.text.Color cHeadderTitleDefaultFontColor = null;
+        public static iTextSharp.text.BaseColor cHeadderTitleDefaultFontColor = null;
         public static int nHeadderTitleDefaultFontSize = 12;
-        public static iTextSharp.text.Color cTableBorderColor = null;
+        public static iTextSharp.text.BaseColor cTableBorderColor = null;
         public static int nTableBorderWidth = 1;
         public static iTextSharp.text.Font fntRedFont = null;
         public static iTextSharp.text.Font fntDefaultBoldFont = null;
         public static string szWarningFontName = "";
         public static iTextSharp.text.Font fntWarningFont = null;
-        public static iTextSharp.text.Color cWarningFontColor = null;
-        public static iTextSharp.text.Color cWarningBackColor = null;
+        public static iTextSharp.text.BaseColor cWarningFontColor = null;
+        public static iTextSharp.text.BaseColor cWarningBackColor = null;
         public static int nWarningFontSize = 9;
         public static string[] szTableCellPadding = {"0","0","0","0" };
         public static int[] nTableCellPadding = new int[4];
@@ -112,7 +112,7 @@ namespace GvErrPdf
             // The footer font is loaded straight from the Windows font path, so it depends on MS
             // Gothic being present at that location.
             Font times = new Font(BaseFont.CreateFont("c:\\windows\\fonts\\msgothic.ttc,0", "Identity-H", true), 8);
-            times.Color = new Color(150, 150, 150);
+            times.Color = new BaseColor(150, 150, 150);
             Paragraph FootTitle = new Paragraph(HeadDocumentTitle, times);
             FootTitle.Alignment = Element.ALIGN_RIGHT;
             iTextSharp.text.pdf.PdfPTable FootTable = new PdfPTable(1);
@@ -129,7 +129,7 @@ namespace GvErrPdf
             string text = writer.PageNumber + " / ";
             float len = ft.BaseFont.GetWidthPoint(text, ft.Size);
 
-            cb.SetRGBColorFill(100, 100, 100);
+            cb.SetRgbColorFill(100, 100, 100);
             cb.BeginText();
             cb.SetFontAndSize(ft.BaseFont, ft.Size);
             // Only "n / " is centred; the total adds to the right of it.
@@ -251,12 +251,12 @@ namespace GvErrPdf
             table.SpacingAfter = aftmg;
             float[] widths = new float[] { 1.0f, 3.0f };
             table.SetWidths(widths);
-            fontTitle.Color = new Color(255, 255, 255);
+            fontTitle.Color = new BaseColor(255, 255, 255);
             PdfPCell errmode = new PdfPCell(new Phrase(vTitle, fontTitle));
             errmode.HorizontalAlignment = Element.ALIGN_RIGHT;
             errmode.VerticalAlignment = Element.ALIGN_MIDDLE;
-            errmode.BackgroundColor = new Color(100, 150, 150);
-            errmode.BorderColor = new Color(0, 50, 0);
+            errmode.BackgroundColor = new BaseColor(100, 150, 150);
+            errmode.BorderColor = new BaseColor(0, 50, 0);
             table.AddCell(errmode);
             PdfPCell errmodeval = new PdfPCell(new Phrase(vValue, fontValue));
             errmodeval.HorizontalAlignment = Element.ALIGN_LEFT;
@@ -397,7 +397,7 @@ namespace GvErrPdf
                     // lalomsgs[1] throw.
                     string[] lalos = headstr.Split(new string[] { "," }, StringSplitOptions.None);
                     Font fntRedFont = FontFactory.GetFont(HeadDocumentTitleFont, "Identity-H", false, 10);
-                    Font fntErrRedFont = FontFactory.GetFont(HeadDocumentTitleFont, "Identity-H", false, 10, iTextSharp.text.Font.BOLD, iTextSharp.text.Color.RED);
+                    Font fntErrRedFont = FontFactory.GetFont(HeadDocumentTitleFont, "Identity-H", false, 10, iTextSharp.text.Font.BOLD, BaseColor.Red);
                     iTextSharp.text.pdf.PdfPTable innerTable;
                     innerTable = new PdfPTable(2);
                     innerTable.LockedWidth = true;
@@ -916,7 +916,7 @@ namespace GvErrPdf
                 hcell.HorizontalAlignment = Element.ALIGN_CENTER;
                 hcell.VerticalAlignment = Element.ALIGN_MIDDLE;
                 hcell.BackgroundColor = cHeadderDefaultBackColor;
-                hcell.BorderColor = new iTextSharp.text.Color(0, 50, 0);
+                hcell.BorderColor = new iTextSharp.text.BaseColor(0, 50, 0);
                 hcell.PaddingTop = nTableCellPadding[0];
                 hcell.PaddingBottom = nTableCellPadding[1];
                 hcell.PaddingLeft = nTableCellPadding[2];

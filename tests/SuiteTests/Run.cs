@@ -60,6 +60,28 @@ namespace SuiteTests
             }
         }
 
+        /// Lays the stand-in for the host's font c:\windows\fonts\msgothic.ttc in dir, as the
+        /// README's start command does: under MONO_IOMAP the code reaches it both by its literal
+        /// name and as c:/windows/fonts/msgothic.ttc.
+        public static void Font(string dir)
+        {
+            Directory.CreateDirectory(Path.Combine(dir, "c:", "windows", "fonts"));
+            foreach (var name in new[] { "c:/windows/fonts/msgothic.ttc", "c:\\windows\\fonts\\msgothic.ttc" })
+                Process.Start("ln", "-sf /usr/share/fonts/truetype/wqy/wqy-zenhei.ttc '" + Path.Combine(dir, name) + "'").WaitForExit();
+        }
+
+        /// The text of each page of a PDF, by pdftotext.
+        public static string[] PdfPages(string pdf)
+        {
+            var psi = new ProcessStartInfo("pdftotext", "\"" + pdf + "\" -") { UseShellExecute = false, RedirectStandardOutput = true };
+            using (var p = Process.Start(psi))
+            {
+                string text = p.StandardOutput.ReadToEnd();
+                p.WaitForExit();
+                return text.TrimEnd('\f').Split('\f');
+            }
+        }
+
         public static string Text(string path) => File.ReadAllText(path, Encoding.UTF8);
     }
 }
