@@ -60,6 +60,15 @@ namespace SuiteTests
             }
         }
 
+        /// Whether a process whose command line holds text is running.
+        public static bool Running(string text) =>
+            Directory.GetDirectories("/proc").Any(p =>
+            {
+                try { return File.ReadAllText(p + "/cmdline").Contains(text); }
+                catch (IOException) { return false; }
+                catch (UnauthorizedAccessException) { return false; }
+            });
+
         /// Lays the stand-in for the host's font c:\windows\fonts\msgothic.ttc in dir, as the
         /// README's start command does: under MONO_IOMAP the code reaches it both by its literal
         /// name and as c:/windows/fonts/msgothic.ttc.

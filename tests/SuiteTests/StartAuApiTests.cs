@@ -1,5 +1,4 @@
 using System.IO;
-using System.Linq;
 using System.Text;
 using Xunit;
 
@@ -20,8 +19,7 @@ namespace SuiteTests
             Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(dir, "BV", "CheckList")));
             Assert.Empty(Directory.GetFileSystemEntries(Path.Combine(dir, "BV", "Log")));
             // No viewer is left running from this folder.
-            Assert.DoesNotContain(Directory.GetDirectories("/proc").Where(p => File.Exists(p + "/cmdline")),
-                p => { try { return File.ReadAllText(p + "/cmdline").Contains(dir); } catch (IOException) { return false; } });
+            Assert.False(Run.Running(Path.Combine(dir, "BV")));
             Assert.Matches(@"MODE:BV 処理に\[[0-9.E-]+\]秒かかりました",
                 File.ReadAllText(Path.Combine(dir, "StartAuApi.txt"), Encoding.GetEncoding("Shift_JIS")));
         }
