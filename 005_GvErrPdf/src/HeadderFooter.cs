@@ -809,8 +809,10 @@ namespace GvErrPdf
                             }
                         }
 
+                        // A span never reaches past the rows left before the page break; the
+                        // child row that opens the next page re-opens it for the rest.
                         if (bUseRowSpan)
-                            cell.Rowspan = iUseRowSpan;
+                            cell.Rowspan = Math.Min(iUseRowSpan, nManualNewPageRow - outputRow);
                         if (ColSpans[i] != -1)
                         {
                             cell.Colspan = ColSpans[i];

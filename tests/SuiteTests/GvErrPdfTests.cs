@@ -10,7 +10,7 @@ namespace SuiteTests
     {
         /// Fills the shipped PrintDataPdf.xml, runs the exe in a fresh folder and gives the
         /// written PDF's pages.
-        static string[] Write(System.Action<XmlDocument> fill)
+        static string[] Write(System.Action<XmlDocument> fill, bool layout = false)
         {
             string dir = Run.Fresh("005_GvErrPdf");
             Run.Font(dir);
@@ -21,7 +21,7 @@ namespace SuiteTests
             fill(doc);
             doc.Save(data);
             Run.Exe(dir, "GvErrPdf.exe");
-            return Run.PdfPages(Path.Combine(dir, "ErrorLog.pdf"));
+            return Run.PdfPages(Path.Combine(dir, "ErrorLog.pdf"), layout);
         }
 
         static void Rows(XmlDocument doc, string table, params string[][] rows)
@@ -57,22 +57,34 @@ namespace SuiteTests
         [Fact]
         public void ManualPagingCarriesARowSpanGroupOntoTheNextPage()
         {
+            // Four rows a page: the break cuts the second group after its first row.
+            var groups = new[]
+            {
+                new[] { "■該当工種定義：工種1", "図面1-1 エラーメッセージ", "図面1-2 エラーメッセージ" },
+                new[] { "■該当工種定義：工種2", "図面2-1 エラーメッセージ", "図面2-2 エラーメッセージ" },
+                new[] { "■該当工種定義：工種3", "図面3-1 エラーメッセージ" },
+            };
             var pages = Write(doc =>
             {
-                ((XmlElement)doc.SelectSingleNode("//Table[@ID='Sum']")).SetAttribute("ManualNewPageRow", "4");
-                Rows(doc, "Sum", new[] { "メディア1", "フォルダA", "1" }, new[] { "メディア1", "フォルダB", "2" },
-                     new[] { "メディア1", "フォルダC", "3" }, new[] { "メディア1", "フォルダD", "4" });
-                var recs = doc.SelectNodes("//Table[@ID='Sum']/Data/Rec/Col[1]").Cast<XmlElement>().ToList();
-                recs[0].SetAttribute("RowSpan", "true");
-                foreach (var col in recs.Skip(1)) col.SetAttribute("ChildRowSpan", "true");
-            });
-            string first = pages.Single(p => p.Contains("フォルダA"));
-            string next = pages.Single(p => p.Contains("フォルダD"));
-            Assert.NotEqual(first, next);
-            Assert.Contains("フォルダC", first);
-            Assert.Contains("メディア1", first);
-            Assert.Contains("メディア1", next);
-            Assert.Contains("【ファイル集計】", next);
+                ((XmlElement)doc.SelectSingleNode("//Table[@ID='Cad']")).SetAttribute("ManualNewPageRow", "5");
+                var data = doc.SelectSingleNode("//Table[@ID='Cad']/Data");
+                for (int g = 0; g < groups.Length; g++)
+                    for (int r = 0; r < groups[g].Length; r++)
+                    {
+                        var rec = data.AppendChild(doc.CreateElement("Rec"));
+                        var no = (XmlElement)rec.AppendChild(doc.CreateElement("Col"));
+                        no.InnerText = (g + 1).ToString();
+                        no.SetAttribute(r == 0 ? "RowSpan" : "ChildRowSpan", "true");
+                        rec.AppendChild(doc.CreateElement("Col")).InnerText = groups[g][r];
+                    }
+            }, layout: true);
+            string all = string.Join("\n", pages);
+            foreach (var row in groups.SelectMany(g => g)) Assert.Contains(row, all);
+            // On the next page each group number stands in the first column, left of the messages.
+            var lines = pages.Single(p => p.Contains("図面2-1")).Split('\n');
+            int message = lines.Where(l => l.Contains("図面") || l.Contains("■")).Min(l => l.IndexOfAny("図■".ToCharArray()));
+            foreach (var no in new[] { "2", "3" })
+                Assert.Contains(lines, l => Regex.IsMatch(l, "^ *" + no + "( |$)") && l.IndexOf(no) < message);
         }
     }
 }

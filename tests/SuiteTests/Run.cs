@@ -79,10 +79,10 @@ namespace SuiteTests
                 Process.Start("ln", "-sf /usr/share/fonts/truetype/wqy/wqy-zenhei.ttc '" + Path.Combine(dir, name) + "'").WaitForExit();
         }
 
-        /// The text of each page of a PDF, by pdftotext.
-        public static string[] PdfPages(string pdf)
+        /// The text of each page of a PDF, by pdftotext (-layout keeps the columns apart).
+        public static string[] PdfPages(string pdf, bool layout = false)
         {
-            var psi = new ProcessStartInfo("pdftotext", "\"" + pdf + "\" -") { UseShellExecute = false, RedirectStandardOutput = true };
+            var psi = new ProcessStartInfo("pdftotext", (layout ? "-layout \"" : "\"") + pdf + "\" -") { UseShellExecute = false, RedirectStandardOutput = true };
             using (var p = Process.Start(psi))
             {
                 string text = p.StandardOutput.ReadToEnd();
