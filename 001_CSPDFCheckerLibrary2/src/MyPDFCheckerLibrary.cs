@@ -15,9 +15,8 @@ namespace CSPDFCheckerLibrary2
 		private PdfReader reader;
         private int OutlinesCnt;
         /// <summary>
-        /// Starts true and is only ever set to false by PageThumbCheck. A single page without a
-        /// thumbnail makes it stay false until a new instance is made, because Open does not reset
-        /// it.
+        /// Starts true and is only ever set to false by PageThumbCheck. A single page with a
+        /// thumbnail makes it stay false until the next Open resets it.
         /// </summary>
         private bool PageThumbFlag = true;
         private int StartPageNo;
@@ -69,6 +68,7 @@ namespace CSPDFCheckerLibrary2
             // The error list is cleared before the null test, so a failed Open reports only its
             // own error.
             this.pErrInfoList.Clear();
+            this.PageThumbFlag = true;
             this.PdfFileName = strFileName;
             if (this.PdfFileName == null)
             {
@@ -265,7 +265,7 @@ namespace CSPDFCheckerLibrary2
             //氦工
             try
             {
-                if (!this.IsPdfNameObject(nPageNo, PdfName.Thumb))
+                if (this.IsPdfNameObject(nPageNo, PdfName.Thumb))
                 {
                     this.PageThumbFlag = false;
                 }

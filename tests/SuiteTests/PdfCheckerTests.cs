@@ -89,12 +89,14 @@ namespace SuiteTests
         }
 
         [Fact]
-        public void OnePageWithoutThumbnailFailsTheThumbCheck()
+        public void OnePageWithThumbnailFailsTheThumbCheckUntilTheNextOpen()
         {
-            string both = Stamp(Pdf(2), r => { for (int i = 1; i <= 2; i++) r.GetPageN(i).Put(PdfName.Thumb, new PdfNumber(0)); });
-            Assert.Equal("True", Check(both, p => AllPages(p) && p.GetThumbCheck()));
-            string one = Stamp(Pdf(2), r => r.GetPageN(1).Put(PdfName.Thumb, new PdfNumber(0)));
-            Assert.Equal("False D150007:", Check(one, p => AllPages(p) && p.GetThumbCheck()));
+            string one = Stamp(Pdf(2), r => r.GetPageN(2).Put(PdfName.Thumb, new PdfNumber(0)));
+            var pdf = new MyPDFCheckerLibrary();
+            Assert.True(pdf.Open(one));
+            Assert.Equal("False D150007:", (AllPages(pdf) && pdf.GetThumbCheck()) + Codes(pdf));
+            Assert.True(pdf.Open(Pdf(2)));
+            Assert.True(AllPages(pdf) && pdf.GetThumbCheck());
         }
 
         [Fact]
