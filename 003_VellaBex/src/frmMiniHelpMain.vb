@@ -84,8 +84,8 @@ Public Class frmMiniHelpMain
         Dim strRet As String = getXmlInSettingAll()
         DebugLog("ret:[" & strRet & "]")
 
-        ' Empty only when the XML fails to parse. A file with none of the elements still yields
-        ' six tabs.
+        ' Empty only when the file cannot be read or the XML fails to parse. A file with none of
+        ' the elements still yields six tabs.
         If strRet = "" Then
             ' エラー
         Else
@@ -103,24 +103,24 @@ Public Class frmMiniHelpMain
             Dim strUrl As String = spldat(6)
 
             ' *** ヘルプ画面（MiniHelpMain)のサイズ、座標設定 ***
-            If strTop <> "" Then
+            If IsNumeric(strTop) Then
                 ' CInt rounds decimals to even, so "10.5" gives 10. Comparing first avoids moving
                 ' the window when nothing changed.
                 If Me.Top <> CInt(strTop) Then
                     Me.Top = CInt(strTop)
                 End If
             End If
-            If strLeft <> "" Then
+            If IsNumeric(strLeft) Then
                 If Me.Left <> CInt(strLeft) Then
                     Me.Left = CInt(strLeft)
                 End If
             End If
-            If strWidth <> "" Then
+            If IsNumeric(strWidth) Then
                 If Me.Width <> CInt(strWidth) Then
                     Me.Width = CInt(strWidth)
                 End If
             End If
-            If strHeight <> "" Then
+            If IsNumeric(strHeight) Then
                 If Me.Height <> CInt(strHeight) Then
                     Me.Height = CInt(strHeight)
                 End If
@@ -158,17 +158,17 @@ Public Class frmMiniHelpMain
         Dim modifiedPath As String = gSettingFile 'ファイル名（パス付）
         Dim xmlDoc As System.Xml.XmlDocument = New System.Xml.XmlDocument
         Dim ret As String = ""
-        ' FileShare.ReadWrite lets the file be read while another program still holds it open for
-        ' writing.
-        Dim fsReadXML As New System.IO.FileStream _
-        (modifiedPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-
-        ' ファイル読込
-        Dim tr As TextReader = New StreamReader(fsReadXML, System.Text.Encoding.GetEncoding("UTF-8"))
-        Dim xmlstr As String = tr.ReadToEnd
-        tr.Close()
-
         Try
+            ' FileShare.ReadWrite lets the file be read while another program still holds it open
+            ' for writing. A file that is missing or cannot be opened returns "" like a parse error.
+            Dim fsReadXML As New System.IO.FileStream _
+            (modifiedPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+
+            ' ファイル読込
+            Dim tr As TextReader = New StreamReader(fsReadXML, System.Text.Encoding.GetEncoding("UTF-8"))
+            Dim xmlstr As String = tr.ReadToEnd
+            tr.Close()
+
             'XML 文字列からXML ドキュメントを作成する
             xmlDoc.LoadXml(xmlstr)
             Dim elem As System.Xml.XmlNode = xmlDoc.SelectSingleNode(strTag)
@@ -190,16 +190,16 @@ finish:
         Dim modifiedPath As String = gSettingFile 'ファイル名（パス付）
         Dim xmlDoc As System.Xml.XmlDocument = New System.Xml.XmlDocument
         Dim ret As String = ""
-        Dim fsReadXML As New System.IO.FileStream _
-        (modifiedPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
-
-        ' ファイル読込
-        Dim tr As TextReader = New StreamReader(fsReadXML, System.Text.Encoding.GetEncoding("UTF-8"))
-        Dim xmlstr As String = tr.ReadToEnd
-        tr.Close()
-
         Dim elem As System.Xml.XmlNode
         Try
+            Dim fsReadXML As New System.IO.FileStream _
+            (modifiedPath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite)
+
+            ' ファイル読込
+            Dim tr As TextReader = New StreamReader(fsReadXML, System.Text.Encoding.GetEncoding("UTF-8"))
+            Dim xmlstr As String = tr.ReadToEnd
+            tr.Close()
+
             'XML 文字列からXML ドキュメントを作成する
             xmlDoc.LoadXml(xmlstr)
             ' The // search matches the element at any depth and takes the first one in document

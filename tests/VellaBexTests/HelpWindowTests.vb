@@ -38,4 +38,20 @@ Public Class HelpWindowTests
         Dim lines = File.ReadAllText(log, Encoding.GetEncoding("Shift_JIS"))
         Assert.StartsWith("URL変更実行", lines.Substring(lines.IndexOf("]") + 1))
     End Sub
+
+    <Fact>
+    Public Sub PassesOverASizeThatIsNoNumberAndAMissingFile()
+        Dim dir = Run.Fresh("003_VellaBex")
+        Dim settings = Path.Combine(dir, "VellaBexIni.xml")
+        Dim log = Path.Combine(dir, "VellaBex_DebugLog.txt")
+        File.Delete(log)
+        File.WriteAllText(settings, Ini("View", 50, 60).Replace("<Top>50<", "<Top>50px<"))
+        Using p = Run.Start(dir, "VellaBex.exe")
+            WaitForLog(log, "監視を開始しました。")
+            File.Delete(settings)
+            WaitForLog(log, "ret:[]")
+            File.WriteAllText(settings, Ini("Exit", 120, 240))
+            Assert.True(p.WaitForExit(10000), "the program did not end by itself")
+        End Using
+    End Sub
 End Class
