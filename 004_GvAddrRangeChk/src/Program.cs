@@ -335,6 +335,32 @@ namespace GvAddrRangeChk
 			}
 			DebugAddLog("  →判定:×範囲外");
 
+			DebugAddLog("西側境界座標経度:" + PsInt(defAdr.PosWestLon)
+				+ " 範囲(" + PsInt(seikaAdr.PosWestLon) + "～" + PsInt(seikaAdr.PosEastLon) + ")"
+				+ " と 南側境界座標緯度:" + PsInt(seikaAdr.PosSouthLat)
+				+ " 範囲(" + PsInt(defAdr.PosSouthLat) + "～" + PsInt(defAdr.PosNorthLat) + ")");
+			fWC = ChkBw(seikaAdr.PosWestLon, seikaAdr.PosEastLon, defAdr.PosWestLon);
+			fSL = ChkBw(defAdr.PosSouthLat, defAdr.PosNorthLat, seikaAdr.PosSouthLat);
+			if (fWC && fSL)
+			{
+				DebugAddLog("  →判定:○範囲内");
+				return true;
+			}
+			DebugAddLog("  →判定:×範囲外");
+
+			DebugAddLog("西側境界座標経度:" + PsInt(seikaAdr.PosWestLon)
+				+ " 範囲(" + PsInt(defAdr.PosWestLon) + "～" + PsInt(defAdr.PosEastLon) + ")"
+				+ " と 南側境界座標緯度:" + PsInt(defAdr.PosSouthLat)
+				+ " 範囲(" + PsInt(seikaAdr.PosSouthLat) + "～" + PsInt(seikaAdr.PosNorthLat) + ")");
+			fWC = ChkBw(defAdr.PosWestLon, defAdr.PosEastLon, seikaAdr.PosWestLon);
+			fSL = ChkBw(seikaAdr.PosSouthLat, seikaAdr.PosNorthLat, defAdr.PosSouthLat);
+			if (fWC && fSL)
+			{
+				DebugAddLog("  →判定:○範囲内");
+				return true;
+			}
+			DebugAddLog("  →判定:×範囲外");
+
 
 			return false;
 
@@ -412,7 +438,7 @@ namespace GvAddrRangeChk
 		}
 
 		/// <summary>
-		/// Returns null, not an empty list, when no node matches or loading fails.
+		/// Returns an empty list when no node matches or loading fails.
 		/// </summary>
 		public List<string> GetXmlSelectNodes(string xmlfile, string tag)
 		{
@@ -425,7 +451,7 @@ namespace GvAddrRangeChk
 
 				XmlNodeList nodes = doc.SelectNodes(tag);
 				if (nodes.Count == 0)
-					return null;
+					return outval;
 				foreach (XmlNode node in nodes)
 				{
 					outval.Add(node.InnerText);
@@ -434,7 +460,7 @@ namespace GvAddrRangeChk
 			catch (Exception ex)
 			{
 				System.Diagnostics.Debug.Print(ex.Message);
-				return null;
+				return outval;
 			}
 
 			return outval;
@@ -497,11 +523,11 @@ namespace GvAddrRangeChk
 				string[] fields = rows[i].Split(new[] { "," }, StringSplitOptions.None);
 				for (int c = 0; c < AcodeList.Count; c++)
 				{
-					if (fields[0] == AcodeList[c])
+					if (fields.Count() >= 6 && fields[0] == AcodeList[c])
 					{
-						// Rows with more than six columns are read up to column 9, so they need at
-						// least ten columns.
-						if (fields.Count() <= 6)
+						// Rows with ten or more columns also give minx to maxy; shorter rows leave
+						// them null. Rows with fewer than six columns give no range.
+						if (fields.Count() < 10)
 						{
 							AddressCodeData newadr = new AddressCodeData(
 								fields[0], fields[1], fields[2], fields[3], fields[4], fields[5],

@@ -8,9 +8,10 @@ namespace SuiteTests
     {
         /// Runs the shipped exe with its shipped ini and definition CSV on a deliverable
         /// folder Seika beside it; returns ResultError and the debug log.
-        static (string result, string log) Check(string[] codes, string w, string e, string n, string s, int mode = 1)
+        static (string result, string log) Check(string[] codes, string w, string e, string n, string s, int mode = 1, string csv = null)
         {
             string dir = Run.Fresh("004_GvAddrRangeChk");
+            if (csv != null) File.WriteAllText(Path.Combine(dir, "GvAddrRangeChkDef.csv"), csv, Run.Sjis);
             string ini = Path.Combine(dir, "GvAddrRangeChkIni.XML");
             File.WriteAllText(ini, Run.Text(ini).Replace("<RangeCheckType>1<", "<RangeCheckType>" + mode + "<"));
             string resultFile = Path.Combine(dir, "GvAddrRangeChkResult.XML");
@@ -30,12 +31,25 @@ namespace SuiteTests
         }
 
         [Fact]
-        public void BoundsInsideAListedRangeAreNoError()
+        public void BoundsInsideOrCrossingAListedRangeAreNoError()
         {
             var (result, log) = Check(new[] { "13101" }, "1394400", "1394500", "354100", "354000");
             Assert.Equal("False", result);
             Assert.Contains("[1]つめのデータが範囲内のためエラーではありません", log);
             Assert.Contains("チェック結果：正常", log);
+            // 13101 spans 1394340-1394620 by 353950-354220: a wide short and a tall narrow cross.
+            Assert.Equal("False", Check(new[] { "13101" }, "1394300", "1394700", "354100", "354000").result);
+            Assert.Equal("False", Check(new[] { "13101" }, "1394400", "1394500", "354300", "353900").result);
+        }
+
+        [Fact]
+        public void AnIndexWithoutCodesAndDefinitionRowsOfOtherLengthsStillGiveAResult()
+        {
+            Assert.Equal("False", Check(new string[0], "1394400", "1394500", "354100", "354000").result);
+            var (result, log) = Check(new[] { "13104", "13101" }, "1394400", "1394500", "354100", "354000",
+                csv: "13104,東京都新宿区\r\n13101,東京都千代田区,1394340,1394620,354220,353950,\r\n");
+            Assert.Equal("False", result);
+            Assert.Contains("範囲情報の数:1", log);
         }
 
         [Fact]
