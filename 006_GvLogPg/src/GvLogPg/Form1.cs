@@ -140,9 +140,7 @@ namespace GvLogPg
                     return false;
                 }
 
-                // Only the first six tags are read here. bPrintSection[6] (UseSum) keeps the value
-                // it already holds.
-                for (int i = 0; i < 6; i++)
+                for (int i = 0; i < szPrintTag.Length; i++)
                 {
                     bPrintSection[i] = getXmlValueBool(xDoc, "//Settings/" + szPrintTag[i], bPrintSection[i]);
                 }
@@ -268,6 +266,7 @@ namespace GvLogPg
 
             // テキストファイル全体読み込み
             string szAllData = sr.ReadToEnd();
+            sr.Close();
 
             // 行単位で分割
             string[] szLines = szAllData.Split(new string[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
@@ -742,7 +741,8 @@ namespace GvLogPg
             string[] szDtSpl = szDateTimeBlock.Split(new string[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
 
             // The first non-empty line of the block is the check date and time.
-            this.gCheckDateTime = szDtSpl[0];
+            if (szDtSpl.Length > 0)
+                this.gCheckDateTime = szDtSpl[0];
 
             //-------------------------------------------------------
             // 適用要領項目基準
@@ -828,7 +828,7 @@ namespace GvLogPg
 
                 dgErrorCounter.Rows[rn].Cells[1].Value = num;
 
-                if (int.TryParse(szErrNum[1], out num) == false)
+                if (szErrNum.Length < 2 || int.TryParse(szErrNum[1], out num) == false)
                 {
                     num = 0;
                 }
@@ -2105,6 +2105,7 @@ namespace GvLogPg
             // to exit.
             var p = System.Diagnostics.Process.Start(szErrPdfExe);
             p.WaitForExit();
+            p.Close();
         }
 
         private void CreateErrorLogPdfDataInformation()

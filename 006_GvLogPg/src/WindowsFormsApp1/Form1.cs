@@ -114,9 +114,7 @@ namespace WindowsFormsApp1 {
           return false;
         }
 
-        // The loop stops one short of szPrintTag.Length, so the last section ("UseSum") is never
-        // read from the settings file and keeps its default of true.
-        for (int i = 0; i < (szPrintTag.Length-1); i++) {
+        for (int i = 0; i < szPrintTag.Length; i++) {
           bPrintSection[i] = getXmlValueBool(xDoc,"//Settings/"+ szPrintTag[i],bPrintSection[i]);
         }
 
@@ -182,6 +180,7 @@ namespace WindowsFormsApp1 {
 
       System.IO.StreamReader iSR = new System.IO.StreamReader(szIndexTagFileName, System.Text.Encoding.GetEncoding("Shift-JIS"));
       string szIndexTagList = iSR.ReadToEnd();
+      iSR.Close();
       string[] tIndexTagList = szIndexTagList.Split(new string[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
 
       string szDataDir = Path.Combine(gLogFileRoot, "DATA");
@@ -309,9 +308,10 @@ namespace WindowsFormsApp1 {
 
       szDateData = getErrorLogBlock(szRtfData, "※検査日時※");
       string[] tDateData = szDateData.Split(new string[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
-      // The first non-empty line of the date block becomes the check date. An empty block gives an
-      // empty array, and indexing [0] then throws.
-      gCheckDateTime = tDateData[0];
+      // The first non-empty line of the date block becomes the check date.
+      if (tDateData.Length > 0) {
+        gCheckDateTime = tDateData[0];
+      }
 
       szDateData = getErrorLogBlock(szRtfData, "※適用要領案※");
       tDateData = szDateData.Split(new string[] { "\r\n" }, StringSplitOptions.RemoveEmptyEntries);
@@ -376,7 +376,7 @@ namespace WindowsFormsApp1 {
             ErrData = 0;
           }
           dgErrorCounter.Rows[RowNo].Cells[1].Value = ErrData;
-          if (!int.TryParse(tItemData[1], out ErrData)) {
+          if (tItemData.Length < 2 || !int.TryParse(tItemData[1], out ErrData)) {
             ErrData = 0;
           }
           dgErrorCounter.Rows[RowNo].Cells[2].Value = ErrData;
@@ -1217,6 +1217,7 @@ namespace WindowsFormsApp1 {
       // constructor waits until that tool exits.
       System.Diagnostics.Process p = System.Diagnostics.Process.Start(Pgname);
       p.WaitForExit();
+      p.Close();
     }
 
     private void CreateErrorLogPdfDataInformation() {
