@@ -161,6 +161,7 @@ namespace StartAuApi
                     // The old viewer is killed before its folders are cleared, so its files are no
                     // longer held open when they are deleted.
                     ps[i].Kill();
+                    ps[i].WaitForExit();
                 }
 
                 // Clearing the Log folder before the start removes any ProcEnd.LOC left from an
@@ -173,9 +174,10 @@ namespace StartAuApi
                 cProc.StartInfo.Arguments = null;
                 cProc.StartInfo.UseShellExecute = false;
 
+                // A viewer that cannot be started ends in the message below.
+                cProc.Start();
                 try
                 {
-                    cProc.Start();
                     // WaitForInputIdle throws when the viewer has no message loop. The inner catch
                     // then skips the wait, and the folders are still cleared.
                     cProc.WaitForInputIdle();
