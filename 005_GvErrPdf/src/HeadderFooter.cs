@@ -843,6 +843,11 @@ namespace GvErrPdf
                 catch (Exception e)
                 {
                     Debug.Print("error on PageDataAdd2: InfoType:" + InfoType + " Record:" + reccnt + " Message:" + e.Message );
+                    // Cells already added for the failed record are taken out again, so the next
+                    // record starts a row of its own.
+                    int nRows = table.Rows.Count;
+                    table.CompleteRow();
+                    if (table.Rows.Count > nRows) table.DeleteLastRow();
                 }
             }
             // This adds whatever rows remain after the last page break. If the last break happened
