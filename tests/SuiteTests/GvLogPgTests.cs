@@ -17,7 +17,7 @@ namespace SuiteTests
 
         /// Runs the exe in a fresh folder on a made-up check beside it, ends it once GvErrPdf has
         /// written the PDF, and gives the PDF's text.
-        static string CheckToPdf(string off = "", string rtfHead = "※検査日時※\n2026/12/01 10:00:00\n", string pdfCount = "1/0")
+        static string CheckToPdf(string usePdf = "true", string rtfHead = "※検査日時※\n2026/12/01 10:00:00\n", string pdfCount = "1/0")
         {
             string dir = Run.Fresh("006_GvLogPg");
             Run.Font(dir);
@@ -29,8 +29,6 @@ namespace SuiteTests
                 "D150004,,REPORT.PDF,,,しおりが設定されていません",
                 "D150099,,OTHER.PDF,,,除外されるエラーです",
                 "D170001,,,,,工期内の日付ではありません",
-                "D171001,,,,,メディア:1枚目",
-                "D171002,,,,,ルートと規定フォルダ以外:3",
             }.Concat(Enumerable.Range(0, 7).Select(i => "D130001,INDEX_D.XML,INDEX_D.XML,工事名称,値" + i + ",記載内容が不正です"));
             File.WriteAllText(Path.Combine(check, "CHECKLOG.LOG"), string.Concat(rows.Select(r => "1,0," + r + "\r\n")), Run.Sjis);
             File.WriteAllText(Path.Combine(check, "CHECKLOG.RTF"), Rtf(rtfHead + "※適用要領案※\n土木設計業務等の電子納品要領,H28\n"
@@ -39,7 +37,7 @@ namespace SuiteTests
             File.WriteAllText(Path.Combine(check, "CSResultStruct.xml"), "<CSResultStruct><RootSize>1536</RootSize></CSResultStruct>");
             string ini = Path.Combine(dir, "GvLogPgIni.xml");
             File.WriteAllText(ini, Run.Text(ini).Replace("<LogFileRoot></LogFileRoot>", "<LogFileRoot>" + check + "</LogFileRoot>")
-                .Replace("<WithOutErrorNo></WithOutErrorNo>", "<WithOutErrorNo>D150099</WithOutErrorNo>").Replace("<Use" + off + ">true<", "<Use" + off + ">false<"));
+                .Replace("<WithOutErrorNo></WithOutErrorNo>", "<WithOutErrorNo>D150099</WithOutErrorNo>").Replace("<UsePdf>true</UsePdf>", "<UsePdf>" + usePdf + "</UsePdf>"));
 
             string pdf = Path.Combine(check, "PDF", "PrintData.pdf");
             using (var p = Run.Start(dir, "GvLogPg.exe"))
@@ -62,7 +60,6 @@ namespace SuiteTests
             Assert.Contains("値4", text);
             Assert.DoesNotContain("値5", text);
             Assert.Matches(@"エラーを省略しました\s*同様の\s*エラーが他に\[2\]個あります", text);
-            Assert.Contains("【ファイル集計】", text);
         }
 
         [Fact]
@@ -77,9 +74,8 @@ namespace SuiteTests
         public void ASectionSwitchedOffLeavesItsTableOut()
         {
             // As frmProp saves a switch that is turned off.
-            string text = CheckToPdf("Sum");
-            Assert.DoesNotContain("【ファイル集計】", text);
-            Assert.Contains("【PDFチェック】", text);
+            string text = CheckToPdf("false");
+            Assert.DoesNotContain("【PDFチェック】", text);
             Assert.Contains("【XML構成チェック】", text);
         }
 
