@@ -11,9 +11,6 @@ namespace CSPDFCheckerLibrary2
             ErrArrayList = new System.Collections.ArrayList();
         }
 
-        ~CSPDFErrInfoList()
-        {}
-
         /// <summary>
         /// Entries keep insertion order, so Get(0) returns the first problem added.
         /// </summary>

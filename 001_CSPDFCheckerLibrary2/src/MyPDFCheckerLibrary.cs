@@ -153,27 +153,20 @@ namespace CSPDFCheckerLibrary2
         private bool GetPageSize(int nPageNo, ref int Width, ref int Height, ref int Rotate)
         {
             bool Ret = false;
-            try
-            {
-                // Sizes are truncated to whole points before the range test in PageLayoutCheck.
-                Width = (int)reader.GetPageSize(nPageNo).Width;
-                Height = (int)reader.GetPageSize(nPageNo).Height;
-                PdfNumber pn = reader.GetPageN(nPageNo).GetAsNumber(PdfName.Rotate);
+            // Sizes are truncated to whole points before the range test in PageLayoutCheck.
+            Width = (int)reader.GetPageSize(nPageNo).Width;
+            Height = (int)reader.GetPageSize(nPageNo).Height;
+            PdfNumber pn = reader.GetPageN(nPageNo).GetAsNumber(PdfName.Rotate);
 
-                if (pn != null)
-                {
-                    Rotate = pn.IntValue;
-                }
-                else
-                {
-                    Rotate = 0;
-                }
-                Ret = true;
-            }
-            catch
+            if (pn != null)
             {
-                throw;
+                Rotate = pn.IntValue;
             }
+            else
+            {
+                Rotate = 0;
+            }
+            Ret = true;
             return Ret;
         }
         /// <summary>
@@ -263,16 +256,9 @@ namespace CSPDFCheckerLibrary2
         {
             //サムネ`ルが一つでも氨堞rは、PageThumbFlag=falseの絞A明する。
             //氦工
-            try
+            if (this.IsPdfNameObject(nPageNo, PdfName.Thumb))
             {
-                if (this.IsPdfNameObject(nPageNo, PdfName.Thumb))
-                {
-                    this.PageThumbFlag = false;
-                }
-            }
-            catch
-            {
-                throw;
+                this.PageThumbFlag = false;
             }
         }
         /// <summary>
@@ -380,29 +366,22 @@ namespace CSPDFCheckerLibrary2
             PdfDictionary fontRezObj = new PdfDictionary();
             PdfName[] keyVal = null;
 
-            try
+            keyVal = new PdfName[inObjD.Keys.Count];
+            // Keys are copied to an array first so that each one can be looked up by index.
+            inObjD.Keys.CopyTo(keyVal, 0);
+            for (int loopi = 0; loopi < inObjD.Keys.Count; loopi++)
             {
-                keyVal = new PdfName[inObjD.Keys.Count];
-                // Keys are copied to an array first so that each one can be looked up by index.
-                inObjD.Keys.CopyTo(keyVal, 0);
-                for (int loopi = 0; loopi < inObjD.Keys.Count; loopi++)
+                // ToString of a PdfName starts with '/'. That slash is stripped so a new
+                // PdfName can be built for the lookup.
+                fontRezName = new PdfName(keyVal[loopi].ToString().Substring(1));
+                fontRezObj = inObjD.GetAsDict(fontRezName);
+                // A missing font dictionary causes an exception in FontSearchSub. FontCheck
+                // catches it and reports it as a read error.
+                Ret = this.FontSearchSub(fontRezObj, true);
+                if (!Ret)
                 {
-                    // ToString of a PdfName starts with '/'. That slash is stripped so a new
-                    // PdfName can be built for the lookup.
-                    fontRezName = new PdfName(keyVal[loopi].ToString().Substring(1));
-                    fontRezObj = inObjD.GetAsDict(fontRezName);
-                    // A missing font dictionary causes an exception in FontSearchSub. FontCheck
-                    // catches it and reports it as a read error.
-                    Ret = this.FontSearchSub(fontRezObj, true);
-                    if (!Ret)
-                    {
-                        break;
-                    }
+                    break;
                 }
-            }
-            catch
-            {
-                throw;
             }
             return Ret;
         }
@@ -415,69 +394,62 @@ namespace CSPDFCheckerLibrary2
             bool Ret = false;
             PdfDictionary workID = null;
             PdfArray rArray = null;
-            try
+            workID = inObjD.GetAsDict(PdfName.Fontdescriptor);
+            if (workID == null)
             {
-                workID = inObjD.GetAsDict(PdfName.Fontdescriptor);
-                if (workID == null)
+                // マQレベルのフォント情螭扦匹筏 
+                rArray = inObjD.GetAsArray(PdfName.Descendantfonts);
+                // Type0 fonts keep their descriptor in DescendantFonts. A descendant with no
+                // descriptor is skipped, and if every descendant is skipped, Ret stays false.
+                if (rArray == null)
                 {
-                    // マQレベルのフォント情螭扦匹筏 
-                    rArray = inObjD.GetAsArray(PdfName.Descendantfonts);
-                    // Type0 fonts keep their descriptor in DescendantFonts. A descendant with no
-                    // descriptor is skipped, and if every descendant is skipped, Ret stays false.
+                    // 子のレベルもなければここでデ`タT了 
+                    if (chkRFFlg == false) return true;
+
+                    // Flもなければ参照rg
+                    // シェイプコメントのような付加情螭谓Zであるかもしれないため
+                    // そこからもう一度CきXす
+                    // 本来（ISOの基 {では）xgは/Tだが、硫黄x作成アプリケ`ションiによっては/Rが使われる⒆
+                    // xの浃点Ｊ堀椁踅MにはTの浃点ㄎ弦印
+                    // 浃点Ｑ訾坞小Г蓼Α  
+                    rArray = inObjD.GetAsArray(PdfName.R);
                     if (rArray == null)
                     {
-                        // 子のレベルもなければここでデ`タT了 
-                        if (chkRFFlg == false) return true;
+                        rArray = inObjD.GetAsArray(PdfName.F);
+                    }
+                    // An empty /R or /F array leaves Ret false, so the whole check fails.
+                    if (rArray == null) return true;
 
-                        // Flもなければ参照rg
-                        // シェイプコメントのような付加情螭谓Zであるかもしれないため
-                        // そこからもう一度CきXす
-                        // 本来（ISOの基 {では）xgは/Tだが、硫黄x作成アプリケ`ションiによっては/Rが使われる⒆
-                        // xの浃点Ｊ堀椁踅MにはTの浃点ㄎ弦印
-                        // 浃点Ｑ訾坞小Г蓼Α  
-                        rArray = inObjD.GetAsArray(PdfName.R);
-                        if (rArray == null)
+                    for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
+                    {
+                        workID = (PdfDictionary)rArray.GetAsDict(loopi);
+                        Ret = this.FontSearchSub(workID, false);
+                        if (Ret == false)
                         {
-                            rArray = inObjD.GetAsArray(PdfName.F);
+                            break;
                         }
-                        // An empty /R or /F array leaves Ret false, so the whole check fails.
-                        if (rArray == null) return true;
-
-                        for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
+                    }
+                }
+                else
+                {
+                    for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
+                    {
+                        workID = (PdfDictionary)rArray.GetAsDict(loopi);
+                        workID = workID.GetAsDict(PdfName.Fontdescriptor);
+                        if (workID != null)
                         {
-                            workID = (PdfDictionary)rArray.GetAsDict(loopi);
-                            Ret = this.FontSearchSub(workID, false);
+                            Ret = this.LastFontCheck(workID);
                             if (Ret == false)
                             {
                                 break;
                             }
                         }
                     }
-                    else
-                    {
-                        for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
-                        {
-                            workID = (PdfDictionary)rArray.GetAsDict(loopi);
-                            workID = workID.GetAsDict(PdfName.Fontdescriptor);
-                            if (workID != null)
-                            {
-                                Ret = this.LastFontCheck(workID);
-                                if (Ret == false)
-                                {
-                                    break;
-                                }
-                            }
-                        }
-                    }
-                }
-                else
-                {
-                    Ret = this.LastFontCheck(workID);
                 }
             }
-            catch
+            else
             {
-                throw;
+                Ret = this.LastFontCheck(workID);
             }
             return Ret;
         }
@@ -590,59 +562,52 @@ namespace CSPDFCheckerLibrary2
         private bool BairitsuCheck(PdfArray objArry)
         {
             bool Ret = false;
-            try
+            //条涫X[true]
+            if (objArry.ArrayList.Contains(PdfName.Xyz))
             {
-                //条涫X[true]
-                if (objArry.ArrayList.Contains(PdfName.Xyz))
+                //哎味哀-----------------------
+                if (objArry.GetAsNumber(4) == null)
                 {
-                    //哎味哀-----------------------
-                    if (objArry.GetAsNumber(4) == null)
-                    {
-                        this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "デフォルト");
-                    }
-                    else if (objArry.GetAsNumber(4).FloatValue != 1)
-                    {
-                        // For example, a zoom of 1.5 is reported as "150%". The cast truncates, so
-                        // 0.333 becomes "33%".
-                        int opvalue = (int)(objArry.GetAsNumber(4).FloatValue * 100);
+                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "デフォルト");
+                }
+                else if (objArry.GetAsNumber(4).FloatValue != 1)
+                {
+                    // For example, a zoom of 1.5 is reported as "150%". The cast truncates, so
+                    // 0.333 becomes "33%".
+                    int opvalue = (int)(objArry.GetAsNumber(4).FloatValue * 100);
 
-                        this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, opvalue + "%");
-                    }
-                    else
-                    {
-                        Ret = true;
-                    }
-                }
-                //条涫X[false]----------------
-                else if (objArry.ArrayList.Contains(PdfName.Fit))
-                {
-                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢全体表示｣");
-                }
-                else if (objArry.ArrayList.Contains(PdfName.Fith))
-                {
-                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢幅に合わせる｣");
-                }
-                else if (objArry.ArrayList.Contains(PdfName.Fitbh))
-                {
-                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢描写領域の幅に合わせる｣");
-                }
-                else if (objArry.ArrayList.Contains(PdfName.Fitv))
-                {
-                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢高さに合わせる｣");
-                }
-                else if (objArry.ArrayList.Contains(PdfName.Fitbv))
-                {
-                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢描写領域の高さに合わせる｣");
+                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, opvalue + "%");
                 }
                 else
                 {
-                    //[Fit][FitBH][FitV][FitBV]以外はOK
                     Ret = true;
                 }
             }
-            catch
+            //条涫X[false]----------------
+            else if (objArry.ArrayList.Contains(PdfName.Fit))
             {
-                throw;
+                this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢全体表示｣");
+            }
+            else if (objArry.ArrayList.Contains(PdfName.Fith))
+            {
+                this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢幅に合わせる｣");
+            }
+            else if (objArry.ArrayList.Contains(PdfName.Fitbh))
+            {
+                this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢描写領域の幅に合わせる｣");
+            }
+            else if (objArry.ArrayList.Contains(PdfName.Fitv))
+            {
+                this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢高さに合わせる｣");
+            }
+            else if (objArry.ArrayList.Contains(PdfName.Fitbv))
+            {
+                this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢描写領域の高さに合わせる｣");
+            }
+            else
+            {
+                //[Fit][FitBH][FitV][FitBV]以外はOK
+                Ret = true;
             }
 
             return Ret;
@@ -662,59 +627,52 @@ namespace CSPDFCheckerLibrary2
             bool Ret = false;
             PdfArray KidsArray = null;
 
-            try
+            // A node already visited ends this branch with no match, which guards against
+            // cyclic Kids arrays.
+            if (!this.visitedPageNodes.Add(iObjectNo))
             {
-                // A node already visited ends this branch with no match, which guards against
-                // cyclic Kids arrays.
-                if (!this.visitedPageNodes.Add(iObjectNo))
+                return Ret;
+            }
+            //ＰＤＦオブジェクトを取得
+            PdfDictionary tObj = (PdfDictionary)reader.GetPdfObject(iObjectNo);
+
+            //ペ`ジオブジェクトの涫冤u当か判定
+            if (tObj.Get(PdfName.TYPE).ToString() == PdfName.Page.ToString())
+            {
+                //ペ`ジ数の取得
+                this.StartPageNo += 1;
+
+                //一致判定
+                if (iObjectNo == iStartObjectNo)
+                {
+                    Ret = true;
+                }
+                return Ret;
+            }
+            else
+            {
+                //子供要素のチェック
+                KidsArray = tObj.GetAsArray(PdfName.Kids);
+                if (KidsArray == null)
                 {
                     return Ret;
                 }
-                //ＰＤＦオブジェクトを取得
-                PdfDictionary tObj = (PdfDictionary)reader.GetPdfObject(iObjectNo);
-
-                //ペ`ジオブジェクトの涫冤u当か判定
-                if (tObj.Get(PdfName.TYPE).ToString() == PdfName.Page.ToString())
+                //子供引数（ペ`ジ）のチェック
+                for (int loopi = 0; loopi < KidsArray.ArrayList.Count; loopi++)
                 {
-                    //ペ`ジ数の取得
-                    this.StartPageNo += 1;
-
-                    //一致判定
-                    if (iObjectNo == iStartObjectNo)
+                    PdfIndirectReference Kid = (PdfIndirectReference)KidsArray.GetAsIndirectObject(loopi);
+                    if (Kid != null)
                     {
-                        Ret = true;
-                    }
-                    return Ret;
-                }
-                else
-                {
-                    //子供要素のチェック
-                    KidsArray = tObj.GetAsArray(PdfName.Kids);
-                    if (KidsArray == null)
-                    {
-                        return Ret;
-                    }
-                    //子供引数（ペ`ジ）のチェック
-                    for (int loopi = 0; loopi < KidsArray.ArrayList.Count; loopi++)
-                    {
-                        PdfIndirectReference Kid = (PdfIndirectReference)KidsArray.GetAsIndirectObject(loopi);
-                        if (Kid != null)
+                        //ペ`ジの木碳
+                        Ret = this.GetSearchKinds(Kid.Number, iStartObjectNo);
+                        if (Ret)
                         {
-                            //ペ`ジの木碳
-                            Ret = this.GetSearchKinds(Kid.Number, iStartObjectNo);
-                            if (Ret)
-                            {
-                                break;
-                            }
+                            break;
                         }
                     }
                 }
+            }
 
-            }
-            catch
-            {
-                throw;
-            }
             return Ret;
         }
         /// <summary>
@@ -728,19 +686,12 @@ namespace CSPDFCheckerLibrary2
         {
             bool Ret = false;
 
-            try
+            if (chkobj.Get(PdfName.A) == null && chkobj.Get(PdfName.Dest) == null)
             {
-                if (chkobj.Get(PdfName.A) == null && chkobj.Get(PdfName.Dest) == null)
-                {
-                    this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_LINKOUTLINES, null);
-                    return Ret;
-                }
-                Ret = true;
+                this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_LINKOUTLINES, null);
+                return Ret;
             }
-            catch
-            {
-                throw;
-            }
+            Ret = true;
             return Ret;
         }
         /// <summary>
@@ -750,56 +701,49 @@ namespace CSPDFCheckerLibrary2
         private bool OutlinesCheckWork(PdfDictionary next)
         {
             bool Ret = false;
-            try
+            while (true)
             {
-                while (true)
+                // ある直下の子ノ`ドをチェック（深さ碛Dファ`スト的なもの）
+                PdfIndirectReference First = (PdfIndirectReference)next.Get(PdfName.First);
+                // If Add fails, the node was already visited, and it is skipped so that a
+                // cycle ends the loop.
+                if (First != null && this.visitedOutlineNodes.Add(First.Number))
                 {
-                    // ある直下の子ノ`ドをチェック（深さ碛Dファ`スト的なもの）
-                    PdfIndirectReference First = (PdfIndirectReference)next.Get(PdfName.First);
-                    // If Add fails, the node was already visited, and it is skipped so that a
-                    // cycle ends the loop.
-                    if (First != null && this.visitedOutlineNodes.Add(First.Number))
+                    PdfDictionary obj = (PdfDictionary)reader.GetPdfObject(First.Number);
+                    if (!this.OutlineLinkCheck(obj))
                     {
-                        PdfDictionary obj = (PdfDictionary)reader.GetPdfObject(First.Number);
-                        if (!this.OutlineLinkCheck(obj))
-                        {
-                            //リンクされていないOutlineの存在をチェック
-                            return Ret;
-                        }
-                        // アウトライン数のカウント
-                        this.OutlinesCnt++;
-                        if (!this.OutlinesCheckWork((PdfDictionary)reader.GetPdfObject(First.Number)))
-                        {
-                            // 出来るだけ早く、回fさせる
-                            return Ret;
-                        }
-                    }
-
-                    // PdfName.Title があったら、リンクが存在するかどうかもチェックしておく
-                    if (next.Get((PdfName.Title)) != null
-                        // リンクされていないOutlineの存在をチェック
-                        && !this.OutlineLinkCheck(next))
-                    {
+                        //リンクされていないOutlineの存在をチェック
                         return Ret;
                     }
-
-                    // これから　次の で輾
-                    PdfIndirectReference Next = (PdfIndirectReference)next.Get(PdfName.Next);
-                    // The walk ends at the last sibling or at a repeated node. In both cases the
-                    // check passes.
-                    if (Next == null || !this.visitedOutlineNodes.Add(Next.Number)) break;
-
                     // アウトライン数のカウント
-                    next = (PdfDictionary)reader.GetPdfObject(Next.Number);
                     this.OutlinesCnt++;
+                    if (!this.OutlinesCheckWork((PdfDictionary)reader.GetPdfObject(First.Number)))
+                    {
+                        // 出来るだけ早く、回fさせる
+                        return Ret;
+                    }
                 }
 
-                Ret = true;
+                // PdfName.Title があったら、リンクが存在するかどうかもチェックしておく
+                if (next.Get((PdfName.Title)) != null
+                    // リンクされていないOutlineの存在をチェック
+                    && !this.OutlineLinkCheck(next))
+                {
+                    return Ret;
+                }
+
+                // これから　次の で輾
+                PdfIndirectReference Next = (PdfIndirectReference)next.Get(PdfName.Next);
+                // The walk ends at the last sibling or at a repeated node. In both cases the
+                // check passes.
+                if (Next == null || !this.visitedOutlineNodes.Add(Next.Number)) break;
+
+                // アウトライン数のカウント
+                next = (PdfDictionary)reader.GetPdfObject(Next.Number);
+                this.OutlinesCnt++;
             }
-            catch
-            {
-                throw;
-            }
+
+            Ret = true;
             return Ret;
         }
         /// <summary>
@@ -864,16 +808,9 @@ namespace CSPDFCheckerLibrary2
                 return Ret;
             }
 
-            try
+            if (this.GetPdfObject(nPage, CkPdfName) != null)
             {
-                if (this.GetPdfObject(nPage, CkPdfName) != null)
-                {
-                    Ret = true;
-                }
-            }
-            catch
-            {
-                throw;
+                Ret = true;
             }
 
             return Ret;
@@ -894,14 +831,7 @@ namespace CSPDFCheckerLibrary2
             {
                 return Ret;
             }
-            try
-            {
-                Ret = this.reader.GetPageN(nPage).Get(targetPdfObject);
-            }
-            catch
-            {
-                throw;
-            }
+            Ret = this.reader.GetPageN(nPage).Get(targetPdfObject);
             return Ret;
         }
         public int ErrCount()
