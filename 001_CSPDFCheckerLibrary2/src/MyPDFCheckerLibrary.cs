@@ -55,9 +55,9 @@ namespace CSPDFCheckerLibrary2
             }
         }
         /// <summary>
-        /// PDF硫黄x前処理←オープン
+        /// PDFファイル前処理←オープン
         /// </summary>
-        /// <param name="strFileName">フルパスでのPDF硫黄x</param>
+        /// <param name="strFileName">フルパスでのPDFファイル</param>
         /// <returns>
         /// true ：成功/
         /// false：失敗
@@ -114,7 +114,7 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// PDF硫黄x装C件チェック
+        /// PDFファイルのページ条件チェック
         /// </summary>
         /// <param name="nPageNo"></param>
         /// <returns></returns>
@@ -128,9 +128,9 @@ namespace CSPDFCheckerLibrary2
                 // The thumbnail result goes into PageThumbFlag and is not returned here. Call
                 // GetThumbCheck after every page has been checked.
                 this.pErrInfoList.Clear();
-                //ベ`ジサムネ`ル有眨^`
+                //ページサムネール有無チェック
                 this.PageThumbCheck(nPageNo);
-                //ペ`ジレイアウト
+                //ページレイアウト
                 Ret = this.PageLayoutCheck(nPageNo);
             }
             catch
@@ -140,15 +140,15 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// PDF硫黄xのペ`ジサイズ龊
+        /// PDFファイルのページサイズ取得
         /// </summary>
-        /// <param name="nPageNo">0基，-1v</param>
-        /// <param name="Width">ペ`ジ幅</param>
-        /// <param name="Height">ペ`ジ高さ</param>
-        /// <param name="Rotate">ペ`ジ回D角度</param>
+        /// <param name="nPageNo">ページ番号（1から）</param>
+        /// <param name="Width">ページ幅</param>
+        /// <param name="Height">ページ高さ</param>
+        /// <param name="Rotate">ページ回転角度</param>
         /// <returns>
         /// true ：成功/
-        /// false：失
+        /// false：失敗
         /// </returns>
         private bool GetPageSize(int nPageNo, ref int Width, ref int Height, ref int Rotate)
         {
@@ -170,15 +170,15 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// ペ`ジレイアウトチェック
-        /// A4短辺幅干燥/-15mmから干A4短辺幅土15mmの齊~
-        /// A4U辺幅九S/-15mmから宵A4U辺幅+15mmの齊
-        /// とペ`ジ回DOのみ氦瓜
+        /// ページレイアウトチェック
+        /// A4短辺幅-15mmからA4短辺幅+15mmの範囲、
+        /// A4長辺幅-15mmからA4長辺幅+15mmの範囲
+        /// とページ回転0/180のみ許可
         /// </summary>
-        /// <param name="nPageNo">0基，-1v</param>
+        /// <param name="nPageNo">ページ番号（1から）</param>
         /// <returns>
         /// true ：成功/
-        /// false：失
+        /// false：失敗
         /// </returns>
         private bool PageLayoutCheck(int nPageNo)
         {
@@ -209,12 +209,12 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// Pd硫黄x中のペ`ジ数取得
+        /// PDFファイル中のページ数取得
         /// </summary>
-        /// <param name="nPageNum">ペ`ジ数</param>
+        /// <param name="nPageNum">ページ数</param>
         /// <returns>
         /// true ：成功/
-        /// false：失
+        /// false：失敗
         /// </returns>
         public bool GetPdfPageNum(ref int nPageNum)
         {
@@ -231,7 +231,7 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// PDF硫黄x中の全て页漯_に垢サムネ`ルの有 チェック
+        /// PDFファイル中の全ページのサムネール有無チェック
         /// </summary>
         /// <returns>
         /// true：なし
@@ -249,20 +249,19 @@ namespace CSPDFCheckerLibrary2
             return this.PageThumbFlag;
         }
         /// <summary>
-        /// ペ`ジサムネ`ル有ﾞ`
+        /// ページサムネール有無チェック
         /// </summary>
-        /// <param name="nPageNo">0基，-1v</param>
+        /// <param name="nPageNo">ページ番号（1から）</param>
         private void PageThumbCheck(int nPageNo)
         {
-            //サムネ`ルが一つでも氨堞rは、PageThumbFlag=falseの絞A明する。
-            //氦工
+            //サムネールが一つでもあれば、PageThumbFlag=falseにする。
             if (this.IsPdfNameObject(nPageNo, PdfName.Thumb))
             {
                 this.PageThumbFlag = false;
             }
         }
         /// <summary>
-        /// 暗号化硫黄xかどうかチェック
+        /// 暗号化ファイルかどうかチェック
         /// </summary>
         /// <returns>
         /// true：非暗号化
@@ -292,11 +291,11 @@ namespace CSPDFCheckerLibrary2
         }
 
         /// <summary>
-        /// 全叶卞フォ`トが箐氓毪熙筏蓼Α
+        /// 全ページのフォントが埋め込まれていないかチェック
         /// </summary>
         /// <returns>
-        /// true：フォ`ト箐
-        /// false：フォ`ト未箐
+        /// true：フォント未埋込
+        /// false：フォント埋込あり
         /// </returns>
         public bool FontCheck()
         {
@@ -363,7 +362,7 @@ namespace CSPDFCheckerLibrary2
         {
             bool Ret = true;
             PdfName fontRezName = null;
-            PdfDictionary fontRezObj = new PdfDictionary();
+            PdfDictionary fontRezObj = null;
             PdfName[] keyVal = null;
 
             keyVal = new PdfName[inObjD.Keys.Count];
@@ -397,21 +396,17 @@ namespace CSPDFCheckerLibrary2
             workID = inObjD.GetAsDict(PdfName.Fontdescriptor);
             if (workID == null)
             {
-                // マQレベルのフォント情螭扦匹筏 
+                // 子レベルのフォント情報でチェック
                 rArray = inObjD.GetAsArray(PdfName.Descendantfonts);
                 // Type0 fonts keep their descriptor in DescendantFonts. A descendant with no
                 // descriptor is skipped, and if every descendant is skipped, Ret stays false.
                 if (rArray == null)
                 {
-                    // 子のレベルもなければここでデ`タT了 
+                    // 子のレベルもなければここでデータ終了
                     if (chkRFFlg == false) return true;
 
-                    // Flもなければ参照rg
-                    // シェイプコメントのような付加情螭谓Zであるかもしれないため
-                    // そこからもう一度CきXす
-                    // 本来（ISOの基 {では）xgは/Tだが、硫黄x作成アプリケ`ションiによっては/Rが使われる⒆
-                    // xの浃点Ｊ堀椁踅MにはTの浃点ㄎ弦印
-                    // 浃点Ｑ訾坞小Г蓼Α  
+                    // /Rか/Fの配列があれば、その要素のフォント情報を
+                    // もう一度チェックする
                     rArray = inObjD.GetAsArray(PdfName.R);
                     if (rArray == null)
                     {
@@ -422,7 +417,7 @@ namespace CSPDFCheckerLibrary2
 
                     for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
                     {
-                        workID = (PdfDictionary)rArray.GetAsDict(loopi);
+                        workID = rArray.GetAsDict(loopi);
                         Ret = this.FontSearchSub(workID, false);
                         if (Ret == false)
                         {
@@ -434,7 +429,7 @@ namespace CSPDFCheckerLibrary2
                 {
                     for (int loopi = 0; loopi < rArray.ArrayList.Count; loopi++)
                     {
-                        workID = (PdfDictionary)rArray.GetAsDict(loopi);
+                        workID = rArray.GetAsDict(loopi);
                         workID = workID.GetAsDict(PdfName.Fontdescriptor);
                         if (workID != null)
                         {
@@ -454,12 +449,12 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// 実f癜l悉悛Δ幛螭猡楗猡ⅳ悉长俚蓼Α
+        /// フォント記述子に埋込フォントがないかチェック
         /// </summary>
         /// <param name="inObjD"></param>
         /// <returns>
-        /// true：フォント情箐
-        /// false：フォント情未箐
+        /// true：フォント未埋込
+        /// false：フォント埋込あり
         /// </returns>
         private bool LastFontCheck(PdfDictionary inObjD)
         {
@@ -483,13 +478,13 @@ namespace CSPDFCheckerLibrary2
         /// OpenActionチェック
         /// </summary>
         /// <returns>
-        /// true：条件接
-        /// false：条件接未
+        /// true：条件一致
+        /// false：条件不一致
         /// </returns>
         public bool OpenActionCheck()
         {
-            bool Ret = false; ;
-            PdfArray cnk = null;
+            bool Ret = false;
+            PdfArray destArray = null;
             try
             {
                 this.pErrInfoList.Clear();
@@ -506,14 +501,14 @@ namespace CSPDFCheckerLibrary2
                 }
                 if (OpenActionObj.GetType() == typeof(PdfArray))
                 {
-                    cnk = (PdfArray)OpenActionObj;
+                    destArray = (PdfArray)OpenActionObj;
                 }
                 else
                 {
                     // An action dictionary carries its destination in /D. A named destination,
                     // such as a string or a name, is not resolved and is reported as the default.
-                    cnk = ((PdfDictionary)OpenActionObj).GetAsArray(PdfName.D);
-                    if (cnk == null)
+                    destArray = ((PdfDictionary)OpenActionObj).GetAsArray(PdfName.D);
+                    if (destArray == null)
                     {
                         this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "デフォルト");
                         return Ret;
@@ -521,18 +516,18 @@ namespace CSPDFCheckerLibrary2
                 }
                 // The zoom result is kept, but the start-page test below can still turn it to
                 // false.
-                Ret = this.BairitsuCheck(cnk);
-                PdfIndirectReference objA1 = cnk.GetAsIndirectObject(0);
+                Ret = this.BairitsuCheck(destArray);
+                PdfIndirectReference destPageRef = destArray.GetAsIndirectObject(0);
                 // The page tree is walked from the Root entry's /Pages entry. The destination's
                 // first element must be an indirect page reference for the page test to run.
-                PdfIndirectReference objR = (PdfIndirectReference)this.reader.Trailer.Get(PdfName.Root);
-                PdfDictionary objH1 = (PdfDictionary)this.reader.GetPdfObject(objR.Number);
-                PdfIndirectReference objPgz = (PdfIndirectReference)objH1.Get(PdfName.Pages);
+                PdfIndirectReference rootRef = (PdfIndirectReference)this.reader.Trailer.Get(PdfName.Root);
+                PdfDictionary catalog = (PdfDictionary)this.reader.GetPdfObject(rootRef.Number);
+                PdfIndirectReference pagesRef = (PdfIndirectReference)catalog.Get(PdfName.Pages);
 
-                if (objPgz == null) return Ret;
-                if (objA1 != null)
+                if (pagesRef == null) return Ret;
+                if (destPageRef != null)
                 {
-                    if (this.GetSearchKinds(objPgz.Number, objA1.Number) == true)
+                    if (this.SearchPageKids(pagesRef.Number, destPageRef.Number) == true)
                     {
                         // StartPageNo is the 1-based position of the target page found during the
                         // walk. If the page is not found, no start-page error is reported.
@@ -552,7 +547,7 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// g小倍率チェック
+        /// 表示倍率チェック
         /// </summary>
         /// <param name="objArry"></param>
         /// <returns>
@@ -562,10 +557,10 @@ namespace CSPDFCheckerLibrary2
         private bool BairitsuCheck(PdfArray objArry)
         {
             bool Ret = false;
-            //条涫X[true]
+            //条件[true]
             if (objArry.ArrayList.Contains(PdfName.Xyz))
             {
-                //哎味哀-----------------------
+                //倍率-----------------------
                 if (objArry.GetAsNumber(4) == null)
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "デフォルト");
@@ -583,7 +578,7 @@ namespace CSPDFCheckerLibrary2
                     Ret = true;
                 }
             }
-            //条涫X[false]----------------
+            //条件[false]----------------
             else if (objArry.ArrayList.Contains(PdfName.Fit))
             {
                 this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_OPENACTION, "｢全体表示｣");
@@ -616,13 +611,13 @@ namespace CSPDFCheckerLibrary2
         /// 子供オブジェクトを探索して、始点である目的のＰＤＦＯｂｊｅｃｔなら第何ページ？
         /// を返り値で返す。
         /// </summary>
-        /// <param name="iObjectNo">探索元となる企qＰＤＦオブジェクトのエントリー氓</param>
-        /// <param name="iStartObjectNo">探索目标ＰＤＦオブジェクトのエントリー氓</param>
+        /// <param name="iObjectNo">探索元となるＰＤＦオブジェクトのエントリー番号</param>
+        /// <param name="iStartObjectNo">探索目標ＰＤＦオブジェクトのエントリー番号</param>
         /// <returns>
         /// true：一致
         /// false：nⅰ
         /// </returns>
-        private bool GetSearchKinds(int iObjectNo, int iStartObjectNo)
+        private bool SearchPageKids(int iObjectNo, int iStartObjectNo)
         {
             bool Ret = false;
             PdfArray KidsArray = null;
@@ -636,10 +631,10 @@ namespace CSPDFCheckerLibrary2
             //ＰＤＦオブジェクトを取得
             PdfDictionary tObj = (PdfDictionary)reader.GetPdfObject(iObjectNo);
 
-            //ペ`ジオブジェクトの涫冤u当か判定
+            //ページオブジェクトか判定
             if (tObj.Get(PdfName.TYPE).ToString() == PdfName.Page.ToString())
             {
-                //ペ`ジ数の取得
+                //ページ数の取得
                 this.StartPageNo += 1;
 
                 //一致判定
@@ -657,14 +652,14 @@ namespace CSPDFCheckerLibrary2
                 {
                     return Ret;
                 }
-                //子供引数（ペ`ジ）のチェック
+                //子供引数（ページ）のチェック
                 for (int loopi = 0; loopi < KidsArray.ArrayList.Count; loopi++)
                 {
-                    PdfIndirectReference Kid = (PdfIndirectReference)KidsArray.GetAsIndirectObject(loopi);
+                    PdfIndirectReference Kid = KidsArray.GetAsIndirectObject(loopi);
                     if (Kid != null)
                     {
-                        //ペ`ジの木碳
-                        Ret = this.GetSearchKinds(Kid.Number, iStartObjectNo);
+                        //ページの木を探索
+                        Ret = this.SearchPageKids(Kid.Number, iStartObjectNo);
                         if (Ret)
                         {
                             break;
@@ -676,7 +671,7 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// Pd硫黄x中のアウトラインの数
+        /// PDFファイル中のアウトラインの数
         /// </summary>
         public int GetOutlinesNum()
         {
@@ -703,7 +698,7 @@ namespace CSPDFCheckerLibrary2
             bool Ret = false;
             while (true)
             {
-                // ある直下の子ノ`ドをチェック（深さ碛Dファ`スト的なもの）
+                // ある直下の子ノードをチェック（深さ優先的なもの）
                 PdfIndirectReference First = (PdfIndirectReference)next.Get(PdfName.First);
                 // If Add fails, the node was already visited, and it is skipped so that a
                 // cycle ends the loop.
@@ -719,20 +714,20 @@ namespace CSPDFCheckerLibrary2
                     this.OutlinesCnt++;
                     if (!this.OutlinesCheckWork((PdfDictionary)reader.GetPdfObject(First.Number)))
                     {
-                        // 出来るだけ早く、回fさせる
+                        // 出来るだけ早く、回帰させる
                         return Ret;
                     }
                 }
 
                 // PdfName.Title があったら、リンクが存在するかどうかもチェックしておく
-                if (next.Get((PdfName.Title)) != null
+                if (next.Get(PdfName.Title) != null
                     // リンクされていないOutlineの存在をチェック
                     && !this.OutlineLinkCheck(next))
                 {
                     return Ret;
                 }
 
-                // これから　次の で輾
+                // これから　次の兄弟へ
                 PdfIndirectReference Next = (PdfIndirectReference)next.Get(PdfName.Next);
                 // The walk ends at the last sibling or at a repeated node. In both cases the
                 // check passes.
@@ -747,11 +742,11 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// 硫黄xアウトラインのチェック
+        /// ファイルアウトラインのチェック
         /// </summary>
         /// <returns>
         /// true：アウトラインチェック正常
-        /// false：アウトラインチェック异常
+        /// false：アウトラインチェック異常
         /// </returns>
         public bool OutlinesCheck()
         {
@@ -772,12 +767,12 @@ namespace CSPDFCheckerLibrary2
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_NOOUTLINES, null);
                     return Ret;
                 }
-                //アウトラインのの子ノ`ド情螭取得
+                //アウトラインの子ノード情報取得
                 this.visitedOutlineNodes.Add(oth.Number);
                 PdfDictionary fromOutlinesTbl = (PdfDictionary)this.reader.GetPdfObject(oth.Number);
                 Ret = this.OutlinesCheckWork(fromOutlinesTbl);
 
-                // 处理中に全部丸Rられていることが判明した
+                // 処理中に全部空であることが判明した
                 if (Ret == true && this.OutlinesCnt == 0)
                 {
                     this.pErrInfoList.add(CSPDFErrInfo.PDF_ERRID_NOOUTLINES, null);
@@ -791,9 +786,9 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// オブジェクトが存在するか判定ａ
+        /// オブジェクトが存在するか判定
         /// </summary>
-        /// <param name="nPage">0基，-1v</param>
+        /// <param name="nPage">ページ番号（1から）</param>
         /// <param name="CkPdfName">存在判定ＰＤＦ名前オブジェクト</param>
         /// <returns>
         /// true：あり
@@ -816,10 +811,10 @@ namespace CSPDFCheckerLibrary2
             return Ret;
         }
         /// <summary>
-        /// 指定されたＰＤＦページ辍{クオブジェクトのＰＤＦＯｂｊｅｃｔをＧＥＴ（取得）する。
+        /// 指定されたＰＤＦページのＰＤＦＯｂｊｅｃｔをＧＥＴ（取得）する。
         /// </summary>
-        /// <param name="nPage">0基，-1v</param>
-        /// <param name="targetPdfObject">ＯｂｊｅｃｔＧＥＴしたｺ螭摔筏胜欷毪ＰＤＦテ`ブル</param>
+        /// <param name="nPage">ページ番号（1から）</param>
+        /// <param name="targetPdfObject">ＧＥＴするＰＤＦ名前オブジェクト</param>
         /// <returns>
         /// オブジェクト
         /// </returns>
