@@ -31,7 +31,7 @@ Public Class frmMiniHelpMain
 
 
     ' 起動時処理
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmMiniHelpMain_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         gSettingFile = Path.Combine(Application.StartupPath, "VellaBexIni.xml")
         gDebugFile = Path.Combine(Application.StartupPath, "VellaBex_DebugLog.txt")
@@ -176,7 +176,7 @@ Public Class frmMiniHelpMain
                 ret = ""
                 GoTo finish
             End If
-            ret = CStr(elem.InnerText)
+            ret = elem.InnerText
         Catch ex As Exception
             ret = ""
         End Try
@@ -208,7 +208,7 @@ finish:
             If elem Is Nothing Then
                 ret = ""
             Else
-                ret = CStr(elem.InnerText)
+                ret = elem.InnerText
             End If
             elem = xmlDoc.SelectSingleNode("//Flag")
             If elem Is Nothing Then
@@ -216,37 +216,37 @@ finish:
                 ' Split gives indexes 0 to 6.
                 ret &= vbTab
             Else
-                ret &= vbTab & CStr(elem.InnerText)
+                ret &= vbTab & elem.InnerText
             End If
             elem = xmlDoc.SelectSingleNode("//Top")
             If elem Is Nothing Then
                 ret &= vbTab
             Else
-                ret &= vbTab & CStr(elem.InnerText)
+                ret &= vbTab & elem.InnerText
             End If
             elem = xmlDoc.SelectSingleNode("//Left")
             If elem Is Nothing Then
                 ret &= vbTab
             Else
-                ret &= vbTab & CStr(elem.InnerText)
+                ret &= vbTab & elem.InnerText
             End If
             elem = xmlDoc.SelectSingleNode("//Width")
             If elem Is Nothing Then
                 ret &= vbTab
             Else
-                ret &= vbTab & CStr(elem.InnerText)
+                ret &= vbTab & elem.InnerText
             End If
             elem = xmlDoc.SelectSingleNode("//Height")
             If elem Is Nothing Then
                 ret &= vbTab
             Else
-                ret &= vbTab & CStr(elem.InnerText)
+                ret &= vbTab & elem.InnerText
             End If
             elem = xmlDoc.SelectSingleNode("//Url")
             If elem Is Nothing Then
                 ret &= vbTab
             Else
-                ret &= vbTab & CStr(elem.InnerText)
+                ret &= vbTab & elem.InnerText
             End If
         Catch ex As Exception
             ret = ""
