@@ -85,16 +85,16 @@ namespace GvAddrRangeChk
 			}
 
 			//99999だけのデータを除外
-			bool fOK = false;
+			bool fCheckNeeded = false;
 			for (int i = 0; i < AcodeList.Count; i++)
 			{
 				if (AcodeList[i] != "99999")
 				{
-					fOK = true;
+					fCheckNeeded = true;
 					break;
 				}
 			}
-			if (fOK == false)
+			if (fCheckNeeded == false)
 			{
 				DebugAddLog("全部の住所コードが99999のためエラーは出力しません");
 				SaveResultData(false);
@@ -384,10 +384,7 @@ namespace GvAddrRangeChk
 			double maxval = double.Parse(maxdata);
 			double chkval = double.Parse(chkdata);
 
-			if (minval <= chkval && chkval <= maxval)
-				return true;
-			else
-				return false;
+			return minval <= chkval && chkval <= maxval;
 		}
 
 		public string AppPath()
@@ -400,10 +397,7 @@ namespace GvAddrRangeChk
 		/// </summary>
 		public string RepChgValData(string orgstr)
 		{
-			string outvstr = orgstr;
-
-			outvstr = outvstr.Replace("%AppPath%", AppPath());
-			return outvstr;
+			return orgstr.Replace("%AppPath%", AppPath());
 		}
 
 		public string GetXmlIniData(string tag)
