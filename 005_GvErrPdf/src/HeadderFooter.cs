@@ -81,19 +81,17 @@ namespace GvErrPdf
         public override void OnStartPage(PdfWriter writer, Document document)
         {
 
-            // This local name hides the static fntRedFont. The title font here is separate from
-            // the table red font.
-            Font fntRedFont = FontFactory.GetFont(HeadDocumentTitleFont, "Identity-H", false , HeadDocumentTitleSize);
-            Font fntNameFont = FontFactory.GetFont(HeadDateNameFont, "Identity-H", false , HeadDateNameSize);
+            Font fntTitleFont = FontFactory.GetFont(HeadDocumentTitleFont, BaseFont.IDENTITY_H, false , HeadDocumentTitleSize);
+            Font fntNameFont = FontFactory.GetFont(HeadDateNameFont, BaseFont.IDENTITY_H, false , HeadDateNameSize);
 
             fntNameFont.SetStyle(iTextSharp.text.Font.UNDERLINE);
             Paragraph para2 = new Paragraph(HeadDateTitle + ":" + HeadDateValue, fntNameFont);
-            para2.Alignment = 2;
+            para2.Alignment = Element.ALIGN_RIGHT;
             document.Add(para2);
 
-            fntRedFont.SetStyle(iTextSharp.text.Font.BOLD);
-            Paragraph para = new Paragraph(HeadDocumentTitle, fntRedFont);
-            para.Alignment = 1;
+            fntTitleFont.SetStyle(iTextSharp.text.Font.BOLD);
+            Paragraph para = new Paragraph(HeadDocumentTitle, fntTitleFont);
+            para.Alignment = Element.ALIGN_CENTER;
             document.Add(para);
 
             // The header runs on every page start, so each page repeats the title and column
@@ -111,9 +109,9 @@ namespace GvErrPdf
         {
             // The footer font is loaded straight from the Windows font path, so it depends on MS
             // Gothic being present at that location.
-            Font times = new Font(BaseFont.CreateFont("c:\\windows\\fonts\\msgothic.ttc,0", "Identity-H", true), 8);
-            times.Color = new BaseColor(150, 150, 150);
-            Paragraph FootTitle = new Paragraph(HeadDocumentTitle, times);
+            Font fntFootFont = new Font(BaseFont.CreateFont("c:\\windows\\fonts\\msgothic.ttc,0", BaseFont.IDENTITY_H, true), 8);
+            fntFootFont.Color = new BaseColor(150, 150, 150);
+            Paragraph FootTitle = new Paragraph(HeadDocumentTitle, fntFootFont);
             FootTitle.Alignment = Element.ALIGN_RIGHT;
             iTextSharp.text.pdf.PdfPTable FootTable = new PdfPTable(1);
             FootTable.TotalWidth = 500;
@@ -241,8 +239,8 @@ namespace GvErrPdf
         /// </summary>
         public static void TitleValueSet(iTextSharp.text.Document document, string vTitle, string vValue, float befmg, float aftmg, int fntsize)
         {
-            Font fontTitle = new Font(BaseFont.CreateFont(@"c:\windows\fonts\msgothic.ttc,0", "Identity-H", true), fntsize);
-            Font fontValue = new Font(BaseFont.CreateFont(@"c:\windows\fonts\msgothic.ttc,0", "Identity-H", true), fntsize);
+            Font fontTitle = new Font(BaseFont.CreateFont(@"c:\windows\fonts\msgothic.ttc,0", BaseFont.IDENTITY_H, true), fntsize);
+            Font fontValue = new Font(BaseFont.CreateFont(@"c:\windows\fonts\msgothic.ttc,0", BaseFont.IDENTITY_H, true), fntsize);
             iTextSharp.text.pdf.PdfPTable table = new PdfPTable(2);
             table.TotalWidth = 500f;
             table.LockedWidth = true;
@@ -281,13 +279,8 @@ namespace GvErrPdf
             {
                 return;
             }
-            string[] cols;
-            // Split never returns null. The column count equals the number of separators plus one.
-            cols = cellsdata.Split(new string[] { "###SEPT###" }, StringSplitOptions.None);
-            if (cols == null)
-            {
-                return;
-            }
+            // The column count equals the number of separators plus one.
+            string[] cols = cellsdata.Split(new string[] { "###SEPT###" }, StringSplitOptions.None);
 
             gInfoType = InfoType;
 
@@ -321,11 +314,7 @@ namespace GvErrPdf
             }
             // For ModeNone or an empty type the columns keep equal widths. Otherwise fColsPer must
             // have exactly cols.Length entries, or SetWidths rejects it.
-            if (InfoType == "ModeNone" || InfoType == "")
-            {
-                ;
-            }
-            else
+            if (InfoType != "ModeNone" && InfoType != "")
             {
                 table.SetWidths(fColsPer);
             }
@@ -396,15 +385,15 @@ namespace GvErrPdf
                     // Each comma-separated item is "label：value[：flag]". An item without "：" makes
                     // lalomsgs[1] throw.
                     string[] lalos = headstr.Split(new string[] { "," }, StringSplitOptions.None);
-                    Font fntRedFont = FontFactory.GetFont(HeadDocumentTitleFont, "Identity-H", false, 10);
-                    Font fntErrRedFont = FontFactory.GetFont(HeadDocumentTitleFont, "Identity-H", false, 10, iTextSharp.text.Font.BOLD, BaseColor.Red);
+                    Font fntLaloFont = FontFactory.GetFont(HeadDocumentTitleFont, BaseFont.IDENTITY_H, false, 10);
+                    Font fntErrRedFont = FontFactory.GetFont(HeadDocumentTitleFont, BaseFont.IDENTITY_H, false, 10, iTextSharp.text.Font.BOLD, BaseColor.Red);
                     iTextSharp.text.pdf.PdfPTable innerTable;
                     innerTable = new PdfPTable(2);
                     innerTable.LockedWidth = true;
                     innerTable.TotalWidth = 300f;
                     innerTable.SetTotalWidth(new float[] { 100f, 200f });
                     innerTable.HorizontalAlignment = Element.ALIGN_LEFT;
-                    PdfPCell ihcell = new PdfPCell(new Phrase(new Paragraph("緯度経度情報", fntRedFont)));
+                    PdfPCell ihcell = new PdfPCell(new Phrase(new Paragraph("緯度経度情報", fntLaloFont)));
                     ihcell.HorizontalAlignment = Element.ALIGN_CENTER;
                     ihcell.BorderColor = cTableBorderColor;
                     ihcell.Colspan = 2;
@@ -414,7 +403,7 @@ namespace GvErrPdf
                     for (int l = 0; l < lalos.Length; l++)
                     {
                         string[] lalomsgs = lalos[l].Split(new string[] { "：" }, StringSplitOptions.None);
-                        ihcell = new PdfPCell(new Phrase(new Paragraph(lalomsgs[0], fntRedFont)));
+                        ihcell = new PdfPCell(new Phrase(new Paragraph(lalomsgs[0], fntLaloFont)));
                         ihcell.HorizontalAlignment = Element.ALIGN_CENTER;
                         ihcell.BackgroundColor = cHeadderDefaultBackColor;
                         ihcell = LaloCellBaseSet(ihcell);
@@ -426,7 +415,7 @@ namespace GvErrPdf
                         }
                         else
                         {
-                            ihcell = new PdfPCell(new Phrase(new Paragraph(lalomsgs[1], fntRedFont)));
+                            ihcell = new PdfPCell(new Phrase(new Paragraph(lalomsgs[1], fntLaloFont)));
                         }
                         ihcell.HorizontalAlignment = Element.ALIGN_LEFT;
                         ihcell = LaloCellBaseSet(ihcell);
@@ -446,7 +435,7 @@ namespace GvErrPdf
                     iTextSharp.text.Phrase myphrase = new iTextSharp.text.Phrase();
                     for (int chgpos = 0; chgpos < cols[i].Length; chgpos++)
                     {
-                        iTextSharp.text.Chunk mycnk = new Chunk();
+                        iTextSharp.text.Chunk mycnk;
                         Boolean chgColorFlg = false;
                         for (int chkpos = 0; chkpos < rileocols.Length; chkpos++)
                         {
@@ -458,8 +447,6 @@ namespace GvErrPdf
                         }
                         if (chgColorFlg)
                         {
-                            // fntRedFont is the static table red font here, not a local one. It
-                            // must be set before rendering.
                             mycnk = new Chunk(cols[i].Substring(chgpos, 1), fntRedFont);
                             myphrase.Add(mycnk);
                         }
@@ -579,14 +566,12 @@ namespace GvErrPdf
             int idx1 = org.IndexOf("（※赤字位置：");
             if (idx1 == -1) return org;
             int idx2 = org.IndexOf("）", idx1);
-            string result = org;
-            string resultnormal = org;
+            string result;
             if (idx2 == -1)
                 result = org.Substring(idx1);
             else
                 result = org.Substring(idx1, idx2 - idx1);
-            resultnormal = org.Replace(result, "");
-            return resultnormal;
+            return org.Replace(result, "");
         }
         static PdfPCell LaloCellBaseSet(PdfPCell tmpcell)
         {
@@ -629,22 +614,17 @@ namespace GvErrPdf
             int[] RowSpanRecords = null;
             int[] RowSpanRemains = null;
             string[] RowSpanNo = null;
-            // The resizes are overwritten by the Repeat arrays just below; those arrays set the
-            // real sizes.
-            Array.Resize<bool>(ref bHasRowSpan, nColsNum);
-            Array.Resize<bool>(ref bHasChildRowSpan, nColsNum);
-
-            bHasRowSpan = Enumerable.ToArray(Enumerable.Repeat(false, nColsNum));
-            bHasChildRowSpan = Enumerable.ToArray(Enumerable.Repeat(false, nColsNum));
-            bBothBorders = Enumerable.ToArray(Enumerable.Repeat(false, nColsNum));
-            RowSpanRecords = Enumerable.ToArray(Enumerable.Repeat(-1, nColsNum));
+            bHasRowSpan = Enumerable.Repeat(false, nColsNum).ToArray();
+            bHasChildRowSpan = Enumerable.Repeat(false, nColsNum).ToArray();
+            bBothBorders = Enumerable.Repeat(false, nColsNum).ToArray();
+            RowSpanRecords = Enumerable.Repeat(-1, nColsNum).ToArray();
             // The defaults are: no span, record -1, span length 1, and no saved text. They persist
             // across records, so a child row reads the values left by its latest parent.
-            RowSpanRemains = Enumerable.ToArray(Enumerable.Repeat(1, nColsNum));
-            RowSpanNo = Enumerable.ToArray(Enumerable.Repeat("", nColsNum));
+            RowSpanRemains = Enumerable.Repeat(1, nColsNum).ToArray();
+            RowSpanNo = Enumerable.Repeat("", nColsNum).ToArray();
 
-            Font fntTable = FontFactory.GetFont(szDefaultFontName, "Identity-H", false, nDefaultFontSize);
-            Font fntTableBold = FontFactory.GetFont(szDefaultFontName, "Identity-H", false, nDefaultFontSize,Font.BOLD );
+            Font fntTable = FontFactory.GetFont(szDefaultFontName, BaseFont.IDENTITY_H, false, nDefaultFontSize);
+            Font fntTableBold = FontFactory.GetFont(szDefaultFontName, BaseFont.IDENTITY_H, false, nDefaultFontSize,Font.BOLD );
 
 
             int chkHeight = 128;
@@ -657,7 +637,7 @@ namespace GvErrPdf
                     string szBefHeadder = getXmlNodeAttr(xRec, "BeforeHedderPrint");
                     XmlNodeList cols = xRec.SelectNodes("Col");
                     // -1 means no ColSpan on this column. The value is reset for every record.
-                    int[] ColSpans = Enumerable.ToArray(Enumerable.Repeat(-1, nColsNum));
+                    int[] ColSpans = Enumerable.Repeat(-1, nColsNum).ToArray();
                     // This looks one record ahead for a RowSpan start, which decides whether the
                     // current row needs a closing bottom border.
                     bool bChkNextRowSpanRecord = chkNextRowSpanData(xDataRecs, reccnt + 1, "Col[@RowSpan='true']");
@@ -667,8 +647,8 @@ namespace GvErrPdf
                         string szChildRowSpan = getXmlNodeAttr(cols[coscnt], "ChildRowSpan");
                         // Each record sets the values again for every column index it has.
                         // nColsNum must be at least cols.Count.
-                        bHasRowSpan[coscnt] = szRowSpan.ToLower() == "true" ? true : false;
-                        bHasChildRowSpan[coscnt] = szChildRowSpan.ToLower() == "true" ? true : false;
+                        bHasRowSpan[coscnt] = szRowSpan.ToLower() == "true";
+                        bHasChildRowSpan[coscnt] = szChildRowSpan.ToLower() == "true";
                         if (bHasRowSpan[coscnt])
                         {
                             RowSpanNo[coscnt] = cols[coscnt].InnerText;
@@ -693,10 +673,7 @@ namespace GvErrPdf
                                 RowSpanRemains[coscnt] += 1;
                             }
                         }
-                        if (bHasRowSpan[coscnt] || bHasChildRowSpan[coscnt])
-                            bBothBorders[coscnt] = true ;
-                        else
-                            bBothBorders[coscnt] = false ;
+                        bBothBorders[coscnt] = bHasRowSpan[coscnt] || bHasChildRowSpan[coscnt];
 
                         string szColSpan = getXmlNodeAttr(cols[coscnt], "ColSpan");
                         if (szColSpan != "")
@@ -747,7 +724,7 @@ namespace GvErrPdf
                             string[] colors = szBackColor.Split(new string[] { "," }, StringSplitOptions.None);
                             // BackColor must be "r,g,b" integers; a bad value throws and drops the
                             // record. The parsed colour is never applied to the cell below.
-                            BackColor = Enumerable.ToArray(Enumerable.Select(colors, s => int.Parse(s)));
+                            BackColor = colors.Select(s => int.Parse(s)).ToArray();
                         }
 
                         string szFontStyle = getXmlNodeAttr(cols[i], "FontStyle");
@@ -879,12 +856,7 @@ namespace GvErrPdf
             {
                 return;
             }
-            string[] cols ;
-            cols = cellsdata.Split(new string[] { "###SEPT###" }, StringSplitOptions.None);
-            if (cols == null)
-            {
-                return;
-            }
+            string[] cols = cellsdata.Split(new string[] { "###SEPT###" }, StringSplitOptions.None);
 
             gInfoType = InfoType;
 
@@ -923,12 +895,10 @@ namespace GvErrPdf
                 hcell.HorizontalAlignment = Element.ALIGN_CENTER;
                 hcell.VerticalAlignment = Element.ALIGN_MIDDLE;
                 hcell.BackgroundColor = cHeadderDefaultBackColor;
-                hcell.BorderColor = new iTextSharp.text.BaseColor(0, 50, 0);
                 hcell.PaddingTop = nTableCellPadding[0];
                 hcell.PaddingBottom = nTableCellPadding[1];
                 hcell.PaddingLeft = nTableCellPadding[2];
                 hcell.PaddingRight = nTableCellPadding[3];
-                // This replaces the fixed colour set a few lines above.
                 hcell.BorderColor = cTableBorderColor;
                 hcell.BorderWidth = nTableBorderWidth;
                 table.AddCell(hcell);
