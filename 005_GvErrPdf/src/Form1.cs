@@ -349,20 +349,20 @@ namespace GvErrPdf
 
                     /////////////////////////////////////////////////
                     //カラムフォント
-                    System.Xml.XmlNode ColFontNameWarkNode = mTable.SelectSingleNode("ColFontName");
-                    System.Xml.XmlNode ColFontSizeWarkNode = mTable.SelectSingleNode("ColFontSize");
+                    System.Xml.XmlNode ColFontNameWorkNode = mTable.SelectSingleNode("ColFontName");
+                    System.Xml.XmlNode ColFontSizeWorkNode = mTable.SelectSingleNode("ColFontSize");
                     // Per-column fonts are keyed by "Mode" + ID and the column index. ColFontSize
                     // needs at least as many entries as ColFontName. For example, names "A,,B"
                     // with sizes "10,,12" give column 1 メイリオ at size 9.
-                    if (ColFontNameWarkNode != null)
+                    if (ColFontNameWorkNode != null)
                     {
-                        string[] szColFontNameWark = mTable.SelectSingleNode("ColFontName").InnerText.Split(new string[] { "," }, StringSplitOptions.None);
-                        string[] szColFontSizeWark = mTable.SelectSingleNode("ColFontSize").InnerText.Split(new string[] { "," }, StringSplitOptions.None);
-                        for (int i = 0; i < szColFontNameWark.Length; i++)
+                        string[] szColFontNameWork = ColFontNameWorkNode.InnerText.Split(new string[] { "," }, StringSplitOptions.None);
+                        string[] szColFontSizeWork = ColFontSizeWorkNode.InnerText.Split(new string[] { "," }, StringSplitOptions.None);
+                        for (int i = 0; i < szColFontNameWork.Length; i++)
                         {
-                            if (szColFontNameWark[i] == "") szColFontNameWark[i] = "メイリオ";
-                            if (szColFontSizeWark[i] == "") szColFontSizeWark[i] = "9";
-                            HeadderFooter.tfont.cifont.Add(new CiTextFont("Mode" + HeadderFooter.szId, i, szColFontNameWark[i], int.Parse(szColFontSizeWark[i])));
+                            if (szColFontNameWork[i] == "") szColFontNameWork[i] = "メイリオ";
+                            if (szColFontSizeWork[i] == "") szColFontSizeWork[i] = "9";
+                            HeadderFooter.tfont.cifont.Add(new CiTextFont("Mode" + HeadderFooter.szId, i, szColFontNameWork[i], int.Parse(szColFontSizeWork[i])));
                         }
                     }
 
@@ -526,8 +526,7 @@ namespace GvErrPdf
                     var mTable = new iTextSharp.text.pdf.PdfPTable(nColsNum);
                     mTable.TotalWidth = nWidth;
                     mTable.LockedWidth = true;
-                    // 0 is left alignment in iTextSharp.
-                    mTable.HorizontalAlignment = 0;
+                    mTable.HorizontalAlignment = Element.ALIGN_LEFT;
                     mTable.SpacingBefore = int.Parse(szMarginUD[0]);
                     mTable.SpacingAfter = int.Parse(szMarginUD[1]);
 
@@ -609,7 +608,7 @@ namespace GvErrPdf
                     var mTable = new iTextSharp.text.pdf.PdfPTable(nColsNum);
                     mTable.TotalWidth = nWidth;
                     mTable.LockedWidth = true;
-                    mTable.HorizontalAlignment = 0;
+                    mTable.HorizontalAlignment = Element.ALIGN_LEFT;
                     mTable.SpacingBefore = int.Parse(szMarginUD[0]);
                     mTable.SpacingAfter = int.Parse(szMarginUD[1]);
 
@@ -636,7 +635,7 @@ namespace GvErrPdf
                         iTextSharp.text.pdf.PdfPCell cellHeadName;
                         cellHeadName = new iTextSharp.text.pdf.PdfPCell(new Phrase(szTmpName, fontCellHead));
                         cellHeadName.HorizontalAlignment = HeadderFooter.getiTextAlignment(szColsAlign[0]);    //0がLeft 1がCetner 2がRight
-                        cellHeadName.VerticalAlignment = 5;      //1が上詰 5が真ん中 
+                        cellHeadName.VerticalAlignment = Element.ALIGN_MIDDLE;
                         cellHeadName.BackgroundColor = HeadderFooter.cHeadderDefaultBackColor;
                         //縦につなぐ
                         cellHeadName.Rowspan = xRowC;
@@ -664,7 +663,7 @@ namespace GvErrPdf
                             {
                                 cell = new iTextSharp.text.pdf.PdfPCell(new Phrase(szTmpHeads[j], fontCellHead));
                                 cell.HorizontalAlignment = HeadderFooter.getiTextAlignment("CENTER");    //0がLeft 1がCetner 2がRight
-                                cell.VerticalAlignment = 5;      //1が上詰 5が真ん中 
+                                cell.VerticalAlignment = Element.ALIGN_MIDDLE;
                                 cell.BackgroundColor = HeadderFooter.cHeadderDefaultBackColor;
                             }
                             else
@@ -673,7 +672,7 @@ namespace GvErrPdf
                                 // j + 1 skips column 0, which holds the name cell, so FPColsAlign
                                 // needs FPColsNum entries. COLHEAD cells are always centred.
                                 cell.HorizontalAlignment = HeadderFooter.getiTextAlignment(szColsAlign[j + 1]);    //0がLeft 1がCetner 2がRight
-                                cell.VerticalAlignment = 5;      //1が上詰 5が真ん中 
+                                cell.VerticalAlignment = Element.ALIGN_MIDDLE;
                                 cell.BackgroundColor = HeadderFooter.cDefaultBackColor;
                             }
 
