@@ -26,10 +26,6 @@ namespace GvLogPg
             List<int> rc_counter = new List<int>();
             string orgerrno ="";
 
-            rc_counter.Clear();
-            strErrno = "";
-            orgerrno ="";
-
             for (int i = 0; i < orglist.Count; i++)
             {
                 // カウンタを加算
@@ -41,7 +37,7 @@ namespace GvLogPg
                     orgerrno = orglist[i].SortKeyNum1 + "_" + orglist[i].SortKeyNum2 + "_" + orglist[i].Errno;
                 }
                 else {
-                    orgerrno = (orglist[i].Errno);
+                    orgerrno = orglist[i].Errno;
                 }
 
 
@@ -108,8 +104,7 @@ namespace GvLogPg
         //
         private void SwapXmlErrList(int cnt1, int cnt2)
         {
-            CErrCsv tmp = new CErrCsv();
-            tmp = XmlErrList[cnt1];
+            CErrCsv tmp = XmlErrList[cnt1];
             XmlErrList[cnt1] = XmlErrList[cnt2];
             XmlErrList[cnt2] = tmp;
         }

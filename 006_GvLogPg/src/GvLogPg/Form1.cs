@@ -843,7 +843,7 @@ namespace GvLogPg
             {
                 System.Windows.Forms.RichTextBox rtb = new RichTextBox();
 
-                string szBuf = rtb.Rtf = System.IO.File.ReadAllText(szErrorLogRtfFile);
+                rtb.Rtf = System.IO.File.ReadAllText(szErrorLogRtfFile);
 
                 string szBuf2 = rtb.Text;
 
@@ -917,8 +917,6 @@ namespace GvLogPg
 
             try
             {
-                int i = 1;
-
                 // The log is Shift-JIS CSV. TextFieldParser keeps a quoted field with commas as
                 // one field.
                 using (TextFieldParser parser = new TextFieldParser(szErrorLogFile, Encoding.GetEncoding("Shift_JIS")))
@@ -935,7 +933,6 @@ namespace GvLogPg
                         // join.
                         string joins = string.Join("####SEPT####", values);
                         gOrgErrorLogList.Add(joins);
-                        i++;
                     }
                 }
             }
@@ -1348,9 +1345,7 @@ namespace GvLogPg
         private string[] datasplit(string szitem)
         {
             // 行ごとに項目を分割
-            string[] strSplit = new string[] { "####SEPT####" };
-            string[] sw_tmp_rev = szitem.Split(strSplit, System.StringSplitOptions.None);
-            return sw_tmp_rev;
+            return szitem.Split(new string[] { "####SEPT####" }, System.StringSplitOptions.None);
         }
 
 
@@ -1367,7 +1362,7 @@ namespace GvLogPg
             int lno = 0;
             string szNg = szErrorStr;
 
-            int ginator = 0;
+            int rowno = 0;
             bool regCheck = false;
 
             // "###CRLF###" stands for a line break inside the one-line log message.
@@ -1398,7 +1393,7 @@ namespace GvLogPg
             {
                 // Lines before the first 該当工種定義 line are skipped. After it, every line except the
                 // dash separator is written.
-                tno = szLines[i + 0].IndexOf("■該当工種定義", 0);
+                tno = szLines[i].IndexOf("■該当工種定義", 0);
                 if (tno >= 0) regCheck = true;
 
                 if (regCheck == false)
@@ -1411,22 +1406,22 @@ namespace GvLogPg
                     continue;
                 }
 
-                string szKakuho = szLines[i + 0];
+                string szKakuho = szLines[i];
 
                 // Tabs become full-width spaces so the columns of the text survive in the grid
                 // cell.
                 szKakuho = szKakuho.Replace("\t", "　");
 
-                ginator = dgCad.Rows.Add();
-                dgCad.Rows[ginator].Cells["dg4colNo"].Value = gn;
-                dgCad.Rows[ginator].Cells["dg4colMessage"].Value = szKakuho;
+                rowno = dgCad.Rows.Add();
+                dgCad.Rows[rowno].Cells["dg4colNo"].Value = gn;
+                dgCad.Rows[rowno].Cells["dg4colMessage"].Value = szKakuho;
 
                 // An empty row follows the チェック図面 line inside the same group.
-                if (szLines[i + 0].IndexOf("■チェック図面", 0) >= 0)
+                if (szLines[i].IndexOf("■チェック図面", 0) >= 0)
                 {
-                    ginator = dgCad.Rows.Add();
-                    dgCad.Rows[ginator].Cells["dg4colNo"].Value = gn;
-                    dgCad.Rows[ginator].Cells["dg4colMessage"].Value = "";
+                    rowno = dgCad.Rows.Add();
+                    dgCad.Rows[rowno].Cells["dg4colNo"].Value = gn;
+                    dgCad.Rows[rowno].Cells["dg4colMessage"].Value = "";
                 }
             }
         }
@@ -1436,7 +1431,7 @@ namespace GvLogPg
             int lno = 0;
             string szNg = szErrorStr;
 
-            int ginator = 0;
+            int rowno = 0;
 
             szNg = szErrorStr.Replace("###CRLF###", "\n");
             lno = szNg.IndexOf("■チェック図面", 0);
@@ -1487,10 +1482,10 @@ namespace GvLogPg
                 if (szErrMes == "")
                     continue;
 
-                ginator = dgSuv.Rows.Add();
-                dgSuv.Rows[ginator].Cells["dgSuvcolNo"].Value = gn;
-                dgSuv.Rows[ginator].Cells["dgSuvcolFilename"].Value = szChkFileName;
-                dgSuv.Rows[ginator].Cells["dgSuvcolMessage"].Value = szErrMes;
+                rowno = dgSuv.Rows.Add();
+                dgSuv.Rows[rowno].Cells["dgSuvcolNo"].Value = gn;
+                dgSuv.Rows[rowno].Cells["dgSuvcolFilename"].Value = szChkFileName;
+                dgSuv.Rows[rowno].Cells["dgSuvcolMessage"].Value = szErrMes;
             }
         }
 
@@ -1616,15 +1611,15 @@ namespace GvLogPg
                             RemoveRecordColData(xN, "FPCol[@Type='COLDATA']");
                             for (int rowcn = 0; rowcn < dgview.Rows.Count; rowcn++)
                             {
-                                XmlNode xOld = xDoc.CreateElement("FPCol");
+                                XmlNode xmlCol = xDoc.CreateElement("FPCol");
 
                                 XmlAttribute newAttr = xDoc.CreateAttribute("Type");
                                 newAttr.InnerText = "COLDATA";
-                                xOld.Attributes.Append(newAttr);
+                                xmlCol.Attributes.Append(newAttr);
 
-                                xOld.InnerText = dgview.Rows[rowcn].Cells[0].Value.ToString();
+                                xmlCol.InnerText = dgview.Rows[rowcn].Cells[0].Value.ToString();
 
-                                xN.AppendChild(xOld);
+                                xN.AppendChild(xmlCol);
                                 xDoc.Save(szPrintData);
 
                             }
@@ -1646,21 +1641,21 @@ namespace GvLogPg
 
                             for (int rowcn = 0; rowcn < dgview.Rows.Count; rowcn++)
                             {
-                                XmlNode xOld = xDoc.CreateElement("FPCol");
+                                XmlNode xmlCol = xDoc.CreateElement("FPCol");
 
                                 XmlAttribute newAttr = xDoc.CreateAttribute("Type");
                                 newAttr.InnerText = "COLDATA";
-                                xOld.Attributes.Append(newAttr);
+                                xmlCol.Attributes.Append(newAttr);
 
                                 // The colIndexInfo columns belong to dgErrorCounter. Each entry is
                                 // "name,errors,warnings".
-                                xOld.InnerText
+                                xmlCol.InnerText
                                     = dgview.Rows[rowcn].Cells["colIndexInfoName"].Value.ToString()
                                     + ","
                                     + dgview.Rows[rowcn].Cells["colIndexInfoErrCnt"].Value.ToString() + ","
                                     + dgview.Rows[rowcn].Cells["colIndexInfoWarCnt"].Value.ToString();
 
-                                xN.AppendChild(xOld);
+                                xN.AppendChild(xmlCol);
                                 xDoc.Save(szPrintData);
                             }
                         }
@@ -1677,15 +1672,15 @@ namespace GvLogPg
 
                         for (int rowcn = 0; rowcn < dgview.Rows.Count; rowcn++)
                         {
-                            XmlNode xOld = xDoc.CreateElement("FPCol");
+                            XmlNode xmlCol = xDoc.CreateElement("FPCol");
 
                             XmlAttribute newAttr = xDoc.CreateAttribute("Type");
                             newAttr.InnerText = "DATA";
-                            xOld.Attributes.Append(newAttr);
+                            xmlCol.Attributes.Append(newAttr);
 
-                            xOld.InnerText = dgview.Rows[rowcn].Cells["colMediaNum"].Value.ToString();
+                            xmlCol.InnerText = dgview.Rows[rowcn].Cells["colMediaNum"].Value.ToString();
 
-                            xN.AppendChild(xOld);
+                            xN.AppendChild(xmlCol);
                             xDoc.Save(szPrintData);
 
                         }
@@ -1701,15 +1696,15 @@ namespace GvLogPg
 
                         for (int rowcn = 0; rowcn < dgview.Rows.Count; rowcn++)
                         {
-                            XmlNode xOld = xDoc.CreateElement("FPCol");
+                            XmlNode xmlCol = xDoc.CreateElement("FPCol");
 
                             XmlAttribute newAttr = xDoc.CreateAttribute("Type");
                             newAttr.InnerText = "DATA";
-                            xOld.Attributes.Append(newAttr);
+                            xmlCol.Attributes.Append(newAttr);
 
-                            xOld.InnerText = dgview.Rows[rowcn].Cells["colSeikaSize"].Value.ToString();
+                            xmlCol.InnerText = dgview.Rows[rowcn].Cells["colSeikaSize"].Value.ToString();
 
-                            xN.AppendChild(xOld);
+                            xN.AppendChild(xmlCol);
                             xDoc.Save(szPrintData);
 
                         }
@@ -1725,15 +1720,15 @@ namespace GvLogPg
                         // record always has a column.
                         if (dgview.Rows.Count == 0)
                         {
-                            XmlNode xOld = xDoc.CreateElement("FPCol");
+                            XmlNode xmlCol = xDoc.CreateElement("FPCol");
 
                             XmlAttribute newAttr = xDoc.CreateAttribute("Type");
                             newAttr.InnerText = "COLDATA";
-                            xOld.Attributes.Append(newAttr);
+                            xmlCol.Attributes.Append(newAttr);
 
-                            xOld.InnerText = "";
+                            xmlCol.InnerText = "";
 
-                            xN.AppendChild(xOld);
+                            xN.AppendChild(xmlCol);
                             xDoc.Save(szPrintData);
 
                             continue;
@@ -1746,15 +1741,15 @@ namespace GvLogPg
                             // and n, and these become CRLF here.
                             szErrEtc = szErrEtc.Replace("\\n", "\r\n");
 
-                            XmlNode xOld = xDoc.CreateElement("FPCol");
+                            XmlNode xmlCol = xDoc.CreateElement("FPCol");
 
                             XmlAttribute newAttr = xDoc.CreateAttribute("Type");
                             newAttr.InnerText = "COLDATA";
-                            xOld.Attributes.Append(newAttr);
+                            xmlCol.Attributes.Append(newAttr);
 
-                            xOld.InnerText = szErrEtc;
+                            xmlCol.InnerText = szErrEtc;
 
-                            xN.AppendChild(xOld);
+                            xN.AppendChild(xmlCol);
                             xDoc.Save(szPrintData);
 
                         }
@@ -2278,11 +2273,11 @@ namespace GvLogPg
             // Produces one TagName child for each separated field, in order. Every caller passes
             // htmltagmode 0.
             string[] szValueList = valuedatalist.Split(new string[]{"####SEPT####"},StringSplitOptions.None);
-            XmlNode xRoomTag = null;
+            XmlNode xRootTag = null;
             XmlNode[] xTag = new XmlNode[1];
             try
             {
-                xRoomTag = xDoc.CreateElement(RootTagName);
+                xRootTag = xDoc.CreateElement(RootTagName);
                 Array.Resize(ref xTag,szValueList.Length);
                 for (int value_No = 0; value_No < szValueList.Length; value_No++)
                 {
@@ -2294,18 +2289,18 @@ namespace GvLogPg
                         value = value.Replace("\\n", "\r\n");
                     xTag[value_No] = xDoc.CreateElement(TagName);
                     xTag[value_No].InnerText = value;
-                    xRoomTag.AppendChild(xTag[value_No]);
+                    xRootTag.AppendChild(xTag[value_No]);
                 }
             }catch (Exception ex)
             {
                 
                 Debug.Print(ex.Message);
                 xTag = null;
-                xRoomTag = null;
+                xRootTag = null;
             }
 
 
-            return xRoomTag;
+            return xRootTag;
         }
 
         private void toolMenuPrintPreview_Click(object sender, EventArgs e)
@@ -2346,7 +2341,7 @@ namespace GvLogPg
 
             // Only the settings are reloaded. The grids and the PDF data keep the state they were
             // built with until the PDF menu is used.
-            bool bflag = initLoad();
+            initLoad();
         }
 
         private bool getXmlValueBool(XmlDocument xDoc, string tagName, bool defaultValue)
