@@ -162,7 +162,6 @@ namespace IconCheck
             //#SpecList要素の値を出力
             XmlNode rNode = xDoc.SelectSingleNode("//ResultData");
             Dictionary<string, string> fList = new Dictionary<string, string>();
-            fList.Clear();
             foreach (XmlNode xNode in xList)
             {
                 //'#<SpecFolder Name="EDR-03v102" SpecID="D120004" SpecName="管理計画（土木）【ICON】" />
@@ -173,7 +172,7 @@ namespace IconCheck
                 if (chkCsResultStructFolder(SeikaPath, specfolder))
                 {
                     //'#重複確認
-                    if (fList.Count <= 0 | !fList.ContainsKey(specid))
+                    if (!fList.ContainsKey(specid))
                     {
                         fList.Add(specid, specname);
                     }
@@ -312,7 +311,7 @@ namespace IconCheck
                     }
                 }
                 cNode = cNode.NextSibling;
-            } while (!(cNode == null));
+            } while (cNode != null);
         }
 
         //'#必須フォルダパス内の指定したファイル名とフォーマット一覧の比較検証
@@ -324,8 +323,6 @@ namespace IconCheck
             XmlNodeList cList = xFileNode.SelectNodes("./ConstantList");
             List<string> conList = new List<string>();
             List<string> conWordList = new List<string>();
-            conList.Clear();
-            conWordList.Clear();
             foreach (XmlNode cNode in cList)
             {
                 conList.Add(cNode.InnerText);
@@ -344,7 +341,7 @@ namespace IconCheck
             {
                 string con = conList[i];
                 //#ファイルネーム判定
-                if (!FileNaameCheckConList(fnames, con))
+                if (!FileNameCheckConList(fnames, con))
                 {
                     errList.Add(conWordList[i]);
                 }
@@ -359,8 +356,6 @@ namespace IconCheck
             List<string> errList = new List<string>();
             XmlNodeList cList = xFileNode.SelectNodes("./ConstantList");
             List<string> conList = new List<string>();
-            conList.Clear();
-            errList.Clear();
             string conStr = "";
             foreach (XmlNode cNode in cList)
             {
@@ -378,7 +373,7 @@ namespace IconCheck
             foreach (string fname in fnames)
             {
                 //#ファイルネーム判定
-                if (!FileNaameCheckConList(fname, conList))
+                if (!FileNameCheckConList(fname, conList))
                 {
                     errList.Add(fname + "\t" + conStr);
                 }
@@ -420,7 +415,6 @@ namespace IconCheck
         private string[] getCsResultStructFolderInFnames(string rootpath, string pathname)
         {
             List<string> rList = new List<string>();
-            rList.Clear();
             String[] rStrList = null;
             XmlDocument xDoc = new XmlDocument();
             //#CSRESULTSTRUCT.XMLを取得
@@ -443,10 +437,10 @@ namespace IconCheck
         }
 
         //'#ファイルネームのチェック
-        private bool FileNaameCheckConList(string fpath, List<string> conlist)
+        private bool FileNameCheckConList(string fpath, List<string> conlist)
         {
             string fname = Path.GetFileName(fpath);
-            bool errflg = false;
+            bool matchflg = false;
             for (int i = 0; i < conlist.Count; i++)
             {
                 // Regex.IsMatch is unanchored, so a pattern matches anywhere in the file name
@@ -454,28 +448,28 @@ namespace IconCheck
                 if (Regex.IsMatch(fname, conlist[i]))
                 {
                     //#正しいファイルネームあり
-                    errflg = true;
+                    matchflg = true;
                     break;
                 }
             }
-            return errflg;
+            return matchflg;
         }
 
         //'#フォルダ内にパターンに一致するファイル存在確認
-        private bool FileNaameCheckConList(string[] fpath, string conpattern)
+        private bool FileNameCheckConList(string[] fpath, string conpattern)
         {
-            bool errflg = false;
+            bool matchflg = false;
             for (int i = 0; i < fpath.Length; i++)
             {
                 string fname = Path.GetFileName(fpath[i]);
                 if (Regex.IsMatch(fname, conpattern))
                 {
                     //#正しいファイルネームあり
-                    errflg = true;
+                    matchflg = true;
                     break;
                 }
             }
-            return errflg;
+            return matchflg;
         }
 
         //'#フォルダフィルター項目型クラス
@@ -504,7 +498,7 @@ namespace IconCheck
             // candidate for the subfolder name rules.
             string[] comInfoList = getCsResultStructFolderInFoldersLike(SeikaPath, "ICON");
             //#比較要素の一覧取得(XMLから)
-            List<ClsFolderFilterSet> bList = new List<ClsFolderFilterSet>();
+            List<ClsFolderFilterSet> ruleSets = new List<ClsFolderFilterSet>();
             foreach (XmlNode sNode in sList)
             {
                 // Name is the parent-path prefix compared against each candidate folder path.
@@ -512,7 +506,6 @@ namespace IconCheck
                 string cName = sNode.Attributes["ID"].InnerText;
                 string cErrorCode = sNode.Attributes["ErrorCode"].InnerText;
                 List<ClsFilter> cFilter = new List<ClsFilter>();
-                cFilter.Clear();
                 XmlNodeList fxList = sNode.SelectNodes("ConstantList");
                 foreach (XmlNode fxNode in fxList)
                 {
@@ -523,7 +516,7 @@ namespace IconCheck
                     });
 
                 }
-                bList.Add(new ClsFolderFilterSet()
+                ruleSets.Add(new ClsFolderFilterSet()
                 {
                     ParentPath = cParentPath,
                     FolderName = cName,
@@ -532,75 +525,74 @@ namespace IconCheck
                 });
             }
             //#一覧取得要素とファイルの比較
-            List<ClsFolderFilterSet> d = new List<ClsFolderFilterSet>();
+            List<ClsFolderFilterSet> folderSets = new List<ClsFolderFilterSet>();
             for (int i = 0; i < comInfoList.Length; i++)
             {
-                d.Add(new ClsFolderFilterSet()
+                folderSets.Add(new ClsFolderFilterSet()
                 {
                     ParentPath = comInfoList[i],
                     FolderName = Path.GetFileName(comInfoList[i])
                 });
             }
             //#一致する親パスフィルターを取得して登録
-            for (int i = 0; i < bList.Count; i++)
+            for (int i = 0; i < ruleSets.Count; i++)
             {
-                string com = bList[i].ParentPath;
+                string com = ruleSets[i].ParentPath;
                 // A rule matches by string prefix on characters, not on whole path segments, and
                 // is case-sensitive. When several SubFolderFormat entries match one folder, the
                 // last one in the list wins, because each match overwrites ErrorCode and Filter.
                 for (int j = 0; j < comInfoList.Length; j++)
                 {
-                    string mat = d[j].ParentPath;
+                    string mat = folderSets[j].ParentPath;
                     int lenp = com.Length;
                     if (lenp <= mat.Length)
                     {
                         if (com == mat.Substring(0, lenp))
                         {
-                            d[j].ErrorCode = bList[i].ErrorCode;
-                            d[j].Filter.Clear();
-                            d[j].Filter.AddRange(bList[i].Filter);
-                            d[j].err = false;
+                            folderSets[j].ErrorCode = ruleSets[i].ErrorCode;
+                            folderSets[j].Filter.Clear();
+                            folderSets[j].Filter.AddRange(ruleSets[i].Filter);
+                            folderSets[j].err = false;
                         }
                     }
                 }
             }
             //#一致したディレクトリに対象があるか検証
-            int dLen = d.Count();
             // Only folders that picked up an ErrorCode from some rule are tested. Here err becomes
             // true once the folder name matches any filter. Folders left false are the ones
             // reported below.
-            for (int i = 0; i < dLen; i++)
+            for (int i = 0; i < folderSets.Count; i++)
             {
-                if (d[i].ErrorCode != null)
+                if (folderSets[i].ErrorCode != null)
                 {
                     //#ファイルの名前を判定
-                    string mf = Path.GetFileName(d[i].FolderName);
-                    d[i].err = false;
-                    for (int j = 0; j < d[i].Filter.Count; j++)
+                    string mf = Path.GetFileName(folderSets[i].FolderName);
+                    folderSets[i].err = false;
+                    for (int j = 0; j < folderSets[i].Filter.Count; j++)
                     {
-                        string ptn = d[i].Filter[j].FilterData;
+                        string ptn = folderSets[i].Filter[j].FilterData;
                         //#パターンの確認
                         if (Regex.IsMatch(mf, ptn))
                         {
-                            d[i].err = true;
+                            folderSets[i].err = true;
                             break;
                         }
                     }
                 }
             }
             //#エラー判定のあるディレクトリを出力
-            for (int i = 0; i < d.Count; i++)
+            for (int i = 0; i < folderSets.Count; i++)
             {
-                if (d[i].ErrorCode != null)
+                if (folderSets[i].ErrorCode != null)
                 {
-                    if (!d[i].err)
+                    if (!folderSets[i].err)
                     {
                         string fstr = "";
-                        for (int j = 0; j < d[i].Filter.Count; j++)
+                        for (int j = 0; j < folderSets[i].Filter.Count; j++)
                         {
-                            fstr += fstr == "" ? d[i].Filter[j].FormatData : "、" + d[i].Filter[j].FormatData;
+                            fstr += fstr == "" ? folderSets[i].Filter[j].FormatData : "、" + folderSets[i].Filter[j].FormatData;
                         }
-                        errList.Add("D120051,%1:::" + Path.GetFileName(d[i].FolderName) + ",%3:::" + fstr + ",%4:::" + d[i].ParentPath);
+                        errList.Add("D120051,%1:::" + Path.GetFileName(folderSets[i].FolderName) + ",%3:::" + fstr + ",%4:::" + folderSets[i].ParentPath);
                     }
                 }
             }
@@ -610,7 +602,6 @@ namespace IconCheck
         private string[] getCsResultStructFolderInFoldersLike(string rootpath, string pathname)
         {
             List<string> rList = new List<string>();
-            rList.Clear();
             string[] rStrList = null;
             //#CSRESULTSTRUCT.XMLを取得
             XmlDocument xDoc = new XmlDocument();
