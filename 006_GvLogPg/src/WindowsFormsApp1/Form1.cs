@@ -140,7 +140,7 @@ namespace WindowsFormsApp1 {
       XmlNode xNode;
       try {
         xNode = xDoc.SelectSingleNode(szPath);
-        if (object.Equals(null, xNode)) {
+        if (xNode == null) {
           return "";
         }
         else {
@@ -199,7 +199,7 @@ namespace WindowsFormsApp1 {
         if(xDoc.HasChildNodes) {
           for(int i = 0; i < tIndexTagList.Length; i++) {
             string szGetData = getIndexTagValue(xDoc, "//" + tIndexTagList[i]);
-            if (object.Equals(null, szGetData)) {
+            if (szGetData == null) {
               continue;
             }
 
@@ -223,7 +223,7 @@ namespace WindowsFormsApp1 {
     private string getIndexTagValue(System.Xml.XmlDocument xdoc, string xpath) {
       try {
         System.Xml.XmlNode xNode = xdoc.SelectSingleNode(xpath);
-        if (object.Equals(null, xNode)) return null;
+        if (xNode == null) return null;
         return xNode.InnerText;
       }
       catch {
@@ -234,7 +234,7 @@ namespace WindowsFormsApp1 {
     private bool setViewAllNodeLoop(XmlNode xNode) {
       int RowNo;
 
-      for (XmlNode xChildNode = xNode; !object.Equals(null, xChildNode); xChildNode = xChildNode.NextSibling) {
+      for (XmlNode xChildNode = xNode; xChildNode != null; xChildNode = xChildNode.NextSibling) {
         if (xChildNode.HasChildNodes) {
           setViewAllNodeLoop(xChildNode.FirstChild);
         }
@@ -812,7 +812,7 @@ namespace WindowsFormsApp1 {
           szOutput = "3";
           if (tDataName[t] == "HeadTitle") {
             xmlRec = xDoc.SelectSingleNode("//FrontPage[@ID='" + tDataName[t] + "']/FPRec[@ID='HeadSeikaName']");
-            if (!object.Equals(null, xmlRec)) {
+            if (xmlRec != null) {
               XmlNode xmlCol = xmlRec.SelectSingleNode("FPCol[@Type='DATA']");
               // The row order here (name, number, app, version) must match the four rows that
               // setSeikaTitleGridView adds.
@@ -821,21 +821,21 @@ namespace WindowsFormsApp1 {
             }
 
             xmlRec = xDoc.SelectSingleNode("//FrontPage[@ID='" + tDataName[t] + "']/FPRec[@ID='HeadSeikaNumber']");
-            if (!object.Equals(null, xmlRec)) {
+            if (xmlRec != null) {
               XmlNode xmlCol = xmlRec.SelectSingleNode("FPCol[@Type='DATA']");
               xmlCol.InnerText = aryDataGrid.Rows[1].Cells[1].Value.ToString();
               xDoc.Save(PrintDataFile);
             }
 
             xmlRec = xDoc.SelectSingleNode("//FrontPage[@ID='" + tDataName[t] + "']/FPRec[@ID='HeadAppName']");
-            if (!object.Equals(null, xmlRec)) {
+            if (xmlRec != null) {
               XmlNode xmlCol = xmlRec.SelectSingleNode("FPCol[@Type='DATA']");
               xmlCol.InnerText = aryDataGrid.Rows[2].Cells[1].Value.ToString();
               xDoc.Save(PrintDataFile);
             }
 
             xmlRec = xDoc.SelectSingleNode("//FrontPage[@ID='" + tDataName[t] + "']/FPRec[@ID='HeadAppVersion']");
-            if (!object.Equals(null, xmlRec)) {
+            if (xmlRec != null) {
               XmlNode xmlCol = xmlRec.SelectSingleNode("FPCol[@Type='DATA']");
               xmlCol.InnerText = aryDataGrid.Rows[3].Cells[1].Value.ToString();
               xDoc.Save(PrintDataFile);
@@ -847,7 +847,7 @@ namespace WindowsFormsApp1 {
           if (tDataName[t] == "HeadYoryo") {
             xmlRec = xDoc.SelectSingleNode("//FrontPage[@ID='HeadTitle']/FPRec[@ID='HeadYoryo']");
 
-            if (!object.Equals(xmlRec, null)) {
+            if (xmlRec != null) {
               RemoveRecordColData(xmlRec, "FPCol[@Type='COLDATA']");
               for (int i = 0; i < aryDataGrid.Rows.Count; i++) {
                 XmlNode xmlCol = xDoc.CreateElement("FPCol");
@@ -867,7 +867,7 @@ namespace WindowsFormsApp1 {
           szOutput = "5";
           if (tDataName[t] == "HeadErrorCount") {
             xmlRec = xDoc.SelectSingleNode("//FrontPage[@ID='HeadTitle']/FPRec[@ID='HeadErrorCount']");
-            if (!object.Equals(xmlRec, null)) {
+            if (xmlRec != null) {
               RemoveRecordColData(xmlRec, "FPCol[@Type='COLDATA']");
               xDoc.Save(PrintDataFile);
               for (int i = 0; i < aryDataGrid.Rows.Count; i++) {
@@ -1229,19 +1229,19 @@ namespace WindowsFormsApp1 {
         xDoc.Load(PrintDataFile);
 
         xNode = xDoc.SelectSingleNode("//HeadDate/HeadDateValue");
-        if (!object.Equals(null, xNode)) {
+        if (xNode != null) {
           xNode.InnerText = gCheckDateTime;
         }
         xDoc.Save(PrintDataFile);
 
         xNode = xDoc.SelectSingleNode("//DocumentFolder");
-        if (!object.Equals(null, xNode)) {
+        if (xNode != null) {
           xNode.InnerText = Path.Combine(gLogFileRoot,gLogFileRootSub);
         }
         xDoc.Save(PrintDataFile);
 
         xNode = xDoc.SelectSingleNode("//DocumentName");
-        if (!object.Equals(null, xNode)) {
+        if (xNode != null) {
           xNode.InnerText = gLogFilePdfName;
         }
         xDoc.Save(PrintDataFile);
@@ -1258,7 +1258,7 @@ namespace WindowsFormsApp1 {
       try {
         aDoc.Load(PdfViewIni);
         aNode = aDoc.SelectSingleNode("//Pdf");
-        if (!object.Equals(null, aNode)) {
+        if (aNode != null) {
           // This must be the same folder and file name that toolMenuPdfView passes to the viewer,
           // so that both refer to the same PDF.
           aNode.InnerText = Path.Combine(Path.Combine(gLogFileRoot, gLogFileRootSub),gLogFilePdfName); ;
@@ -1419,7 +1419,7 @@ namespace WindowsFormsApp1 {
     private bool getXmlValueBool(XmlDocument xDoc, string tagName, bool defaultValue) {
       XmlNode xNode = null;
       xNode = xDoc.SelectSingleNode(tagName);
-      if (object.Equals(null, xNode)) {
+      if (xNode == null) {
         return defaultValue;
       }
 
